@@ -1,0 +1,15 @@
+Imports ESRI.ArcGIS.Desktop.AddIns
+
+Public Class AltSaveProject
+    Inherits Button
+
+    Public Sub New()
+
+    End Sub
+
+    Protected Overrides Sub OnClick()
+    End Sub
+
+    Protected Overrides Sub OnUpdate()
+    End Sub
+End Class
