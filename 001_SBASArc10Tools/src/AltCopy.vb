@@ -84,7 +84,7 @@ Public Class AltCopy
             'loop map's layers; check if layer is an SBAS Cell layer
             'if not a cell layer check if it is an SBAS Vector Layer and set arrow
             For lyrIndex = 0 To pMap.LayerCount - 1
-                If pMap(lyrIndex).GetType Is GetType(IGroupLayer) Then
+                If TypeOf pMap(lyrIndex) Is IGroupLayer Then
                     pGrpLayer = pMap(lyrIndex) 'cast to group layer
                     pcLayer = pGrpLayer 'cast to composite layer
                     Dim rec As Integer

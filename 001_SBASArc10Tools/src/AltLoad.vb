@@ -71,7 +71,7 @@ Public Class AltLoad
         'loop map's layers; check if layer is an SBAS Cell layer
         'if not a cell layer check if it is an SBAS Vector Layer and set arrow
         For lyrIndex = 0 To pMap.LayerCount - 1
-            If TypeOf pMap Is IGroupLayer Then
+            If TypeOf pMap(lyrIndex) Is IGroupLayer Then
                 pGrpLayer = pMap(lyrIndex) 'cast to group layer
                 pcLayer = pGrpLayer 'cast to composite layer
                 Dim rec As Integer

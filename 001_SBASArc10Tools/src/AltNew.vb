@@ -75,7 +75,7 @@ Public Class AltNew
         Dim pFeature As IFeature
         Dim pFields As IFields 'fields of the layer
         For lyrIndex = 0 To pMap.LayerCount - 1
-            If pMap(lyrIndex).GetType Is GetType(IGroupLayer) Then
+            If TypeOf pMap(lyrIndex) Is IGroupLayer Then
                 pGrpLayer = pMap(lyrIndex) 'cast to group layer
                 pcLayer = pGrpLayer 'cast to composite layer
                 For sublayerIndex = 0 To pcLayer.Count - 1

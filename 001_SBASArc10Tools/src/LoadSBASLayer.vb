@@ -85,7 +85,7 @@ Public Class LoadSBASLayer
             For lyrIndex = 0 To pMap.LayerCount - 1
                 ' Every layer in the map is styled, including those present before this click.
                 pLayer = pMap.Layer(lyrIndex)
-                If pLayer.GetType Is GetType(IGroupLayer) Then
+                If TypeOf pLayer Is IGroupLayer Then
                     pGrpLayer = pLayer 'cast to group layer
                     pcLayer = pGrpLayer 'cast to composite layer
                     For sublayerIndex = 0 To pcLayer.Count - 1

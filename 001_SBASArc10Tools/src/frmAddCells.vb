@@ -132,14 +132,14 @@ NextiCount:
         End If
 
         'Start Editing
-        StartEditing(pOLayer)
+        modAddGraphic2Shape.StartEditing(pOLayer)
 
         ' The features are added inside the edit session opened on the target layer. Editing is
         ' stopped before the graphics are cleared, so the conversion still sees them.
         AddGraphic2CurrentLayer(OpMode, pFeatureLayer)
 
         'Stop editing
-        StopEditing()
+        modAddGraphic2Shape.StopEditing()
 
         If chDeleteAllGraphics.CheckState = System.Windows.Forms.CheckState.Checked Then
             ClearGraphics()

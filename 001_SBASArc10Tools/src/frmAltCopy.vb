@@ -177,7 +177,7 @@ Friend Class frmAltCopy
         pMap = GetpMap() 'Initialize the pMap object
 		
 		For layerIdx = 0 To (pMap.LayerCount - 1)
-			If pMap.Layer((layerIdx)).GetType Is GetType(ESRI.ArcGIS.Carto.IGroupLayer) Then 'Check if a layer is a group layer or not.
+			If TypeOf pMap.Layer((layerIdx)) Is ESRI.ArcGIS.Carto.IGroupLayer Then 'Check if a layer is a group layer or not.
 				pGrpLayer = pMap.Layer((layerIdx))
 				pCompositeLayer = pGrpLayer 'Convert the group layer into a composite layer
 				For idx = 0 To (pCompositeLayer.Count - 1)

@@ -138,7 +138,7 @@ ErrSave:
         For nLayer = 0 To pMap.LayerCount - 1
             'get the ILayer on the speified layer in the Map
             pLayer = pMap.Layer(nLayer)
-            If (pLayer.GetType Is GetType(IGroupLayer)) Then
+            If (TypeOf pLayer Is IGroupLayer) Then
                 pGroupLayer = pLayer
                 pCompositeLayer = pGroupLayer
 

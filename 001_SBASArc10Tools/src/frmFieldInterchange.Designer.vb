@@ -31,7 +31,7 @@ Partial Class frmFieldInterchange
     Public WithEvents cmbAltName As System.Windows.Forms.ComboBox
     Public WithEvents cmbAltID As System.Windows.Forms.ComboBox
     Public WithEvents Label11 As System.Windows.Forms.Label
-    Public WithEvents Line1 As Microsoft.VisualBasic.PowerPacks.LineShape
+    Public WithEvents Line1 As System.Windows.Forms.Label
     Public WithEvents Label10 As System.Windows.Forms.Label
     Public WithEvents Label9 As System.Windows.Forms.Label
     Public WithEvents Label8 As System.Windows.Forms.Label
@@ -42,15 +42,13 @@ Partial Class frmFieldInterchange
     Public WithEvents Label3 As System.Windows.Forms.Label
     Public WithEvents Label2 As System.Windows.Forms.Label
     Public WithEvents Label1 As System.Windows.Forms.Label
-    Public WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
-        Me.ShapeContainer1 = New Microsoft.VisualBasic.PowerPacks.ShapeContainer()
-        Me.Line1 = New Microsoft.VisualBasic.PowerPacks.LineShape()
+        Me.Line1 = New System.Windows.Forms.Label()
         Me.cmbConfidence = New System.Windows.Forms.ComboBox()
         Me.cmbFlux = New System.Windows.Forms.ComboBox()
         Me.cmbCell = New System.Windows.Forms.ComboBox()
@@ -76,24 +74,12 @@ Partial Class frmFieldInterchange
         Me.Label1 = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '
-        'ShapeContainer1
-        '
-        Me.ShapeContainer1.Location = New System.Drawing.Point(0, 0)
-        Me.ShapeContainer1.Margin = New System.Windows.Forms.Padding(0)
-        Me.ShapeContainer1.Name = "ShapeContainer1"
-        Me.ShapeContainer1.Shapes.AddRange(New Microsoft.VisualBasic.PowerPacks.Shape() {Me.Line1})
-        Me.ShapeContainer1.Size = New System.Drawing.Size(337, 370)
-        Me.ShapeContainer1.TabIndex = 23
-        Me.ShapeContainer1.TabStop = False
-        '
         'Line1
         '
-        Me.Line1.BorderColor = System.Drawing.SystemColors.AppWorkspace
+        Me.Line1.BackColor = System.Drawing.SystemColors.AppWorkspace
         Me.Line1.Name = "Line1"
-        Me.Line1.X1 = 16
-        Me.Line1.X2 = 312
-        Me.Line1.Y1 = 114
-        Me.Line1.Y2 = 114
+        Me.Line1.Location = New System.Drawing.Point(16, 114)
+        Me.Line1.Size = New System.Drawing.Size(296, 1)
         '
         'cmbConfidence
         '
@@ -425,7 +411,7 @@ Partial Class frmFieldInterchange
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.ShapeContainer1)
+        Me.Controls.Add(Me.Line1)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Location = New System.Drawing.Point(4, 27)

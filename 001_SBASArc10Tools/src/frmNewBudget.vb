@@ -163,7 +163,7 @@ ErrHandler:
 
                 pParentLayer.Name = pParentLayer.Name & " (Macro Budget Cell)"
             ElseIf sGraphicType = "3" Then
-                pParentLayer = pMap.FocusMap.Layer(0)
+                pParentLayer = pMap.Layer(0)
                 'Create Macro Budget Layer Attributes
                 CreateFeatureAttributes(macroAlt.Id, "flux", False)
 
@@ -427,7 +427,7 @@ ErrHandler:
                         ' Children of a group layer are checked by group index and child index.
                         ' Names whose first ten characters are "Confidence" are left out.
                         If Check_IsCellLayer(j, "True", i) = True Then
-                            If Not Left(pUpdateLayer.Name, 10) = "Confidence" Then
+                            If Not Strings.Left(pUpdateLayer.Name, 10) = "Confidence" Then
                                 cellLayerCount = cellLayerCount + 1
                                 ' Load the combo box with the Cell Layer Names
                                 cmbLayer.Items.Add(pUpdateLayer.Name)
@@ -436,8 +436,8 @@ ErrHandler:
                     Next i
                 Else
                     ' Top-level layers are checked by map index alone.
-                    If Check_IsCellLayer(j) = True Then
-                        If Not Left(pMap.Layer(j).Name, 10) = "Confidence" Then
+                    If Check_IsCellLayer(j, False) = True Then
+                        If Not Strings.Left(pMap.Layer(j).Name, 10) = "Confidence" Then
                             cellLayerCount = cellLayerCount + 1
                             ' Load the combo box with the Cell Layer Names
                             cmbLayer.Items.Add(pMap.Layer(j).Name)

@@ -88,7 +88,7 @@ Friend Class frmRemoveMacro
         pAppROT = New AppROT
 
         For intApp = 0 To pAppROT.Count - 1
-            If pAppROT.Item(intApp).GetType Is GetType(IMxApplication) Then
+            If TypeOf pAppROT.Item(intApp) Is IMxApplication Then
                 pApp = pAppROT.Item(intApp)
                 Exit For
             End If
@@ -98,7 +98,7 @@ Friend Class frmRemoveMacro
         pMap = pDoc.FocusMap
 
         For intCount = 0 To pMap.LayerCount - 1
-            If pLayer.GetType Is GetType(IGroupLayer) Then
+            If TypeOf pLayer Is IGroupLayer Then
                 pGroupLayer = pLayer
                 pLayer1 = pGroupLayer
                 For intLayer = 0 To pLayer1.Count - 1
@@ -174,7 +174,7 @@ Friend Class frmRemoveMacro
         pMap = pDoc.FocusMap
 
         For intCount = 0 To pMap.LayerCount - 1
-            If pMap.Layer(intCount).GetType Is GetType(IGroupLayer) Then
+            If TypeOf pMap.Layer(intCount) Is IGroupLayer Then
                 pGroupLayer = pMap.Layer(intCount)
                 pLayer1 = pGroupLayer
                 For intLayer = 0 To pLayer1.Count - 1

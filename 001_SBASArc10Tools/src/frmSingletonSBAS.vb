@@ -440,7 +440,7 @@ Public Class frmSingletonSBAS
    Function GetMxApplicationFromArcMap(ByVal application As ESRI.ArcGIS.Framework.IApplication) As ESRI.ArcGIS.Carto.IMap
 
       If application Is Nothing Then Return Nothing
-      If Not (application.GetType Is GetType(ESRI.ArcGIS.ArcMapUI.IMxApplication)) Then Return Nothing
+      If Not (TypeOf application Is ESRI.ArcGIS.ArcMapUI.IMxApplication) Then Return Nothing
 
       Dim pMxAppl As ESRI.ArcGIS.ArcMapUI.IMxApplication = application
       Return pMxAppl

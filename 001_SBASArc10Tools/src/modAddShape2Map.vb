@@ -39,12 +39,12 @@ Module modAddShape2Map
 
       'Use factory to open shapefile workspace
       pDataSourceFactory = New GUID("{A06ADB96-D95C-11D1-AA81-00C04FA33A15}")
-      pWorkspaceFactory = Activator.CreateInstance(Type.GetTypeFromCLSID(pDataSourceFactory))
+      pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
       pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(strPath, 0)
 
       'Open feature class
       pDataSourceFactory = New GUID("{E663A651-8AAD-11D0-BEC7-00805F7C4268}")
-      pFeatureLayer = Activator.CreateInstance(Type.GetTypeFromCLSID(pDataSourceFactory))
+      pFeatureLayer = New FeatureLayer
       pFeatureLayer.FeatureClass = pFeatureWorkspace.OpenFeatureClass(strFeatClass)
       pFeatureLayer.Name = pFeatureLayer.FeatureClass.AliasName
       pFeatureClass = pFeatureLayer.FeatureClass
@@ -91,7 +91,7 @@ Err:
 
       'Use factory to open shapefile workspace
       pDataSourceFactory = New GUID("{A06ADB96-D95C-11D1-AA81-00C04FA33A15}")
-      pWorkspaceFactory = Activator.CreateInstance(Type.GetTypeFromCLSID(pDataSourceFactory))
+      pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
       pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(strPath, 0)
 
       ' strPath is ByRef, so the caller's string loses one trailing backslash. The workspace is
@@ -102,7 +102,7 @@ Err:
 
       'Open feature class
       pDataSourceFactory = New GUID("{E663A651-8AAD-11D0-BEC7-00805F7C4268}")
-      pFeatureLayer = Activator.CreateInstance(Type.GetTypeFromCLSID(pDataSourceFactory))
+      pFeatureLayer = New FeatureLayer
       pFeatureLayer.FeatureClass = pFeatureWorkspace.OpenFeatureClass(strFeatureClassName)
       pFeatureLayer.Name = pFeatureLayer.FeatureClass.AliasName
       pFeatureClass = pFeatureLayer.FeatureClass

@@ -524,7 +524,7 @@ ErrorHandler:
 
         'Get an application object
         For i = 0 To pRot.Count - 1
-            If pRot.Item(i).GetType Is GetType(ESRI.ArcGIS.ArcMapUI.IMxApplication) Then
+            If TypeOf pRot.Item(i) Is ESRI.ArcGIS.ArcMapUI.IMxApplication Then
                 app = pRot.Item(i)
                 Exit For
             End If
@@ -535,7 +535,7 @@ ErrorHandler:
 
         For i = 0 To pMap.LayerCount - 1
             pLayer_SF = pMap.Layer(i)
-            If pLayer_SF.GetType Is GetType(IGroupLayer) Then
+            If TypeOf pLayer_SF Is IGroupLayer Then
                 pGroupLayerCheck = pLayer_SF
                 pCompLayer = pGroupLayerCheck
                 For iSubLayers = 0 To pCompLayer.Count - 1
@@ -641,7 +641,7 @@ ErrorHandler:
         'Get the application object
         pRot = New AppROT
         For iLayer = 0 To pRot.Count - 1
-            If pRot.Item(iLayer).GetType Is GetType(ESRI.ArcGIS.ArcMapUI.IMxApplication) Then
+            If TypeOf pRot.Item(iLayer) Is ESRI.ArcGIS.ArcMapUI.IMxApplication Then
                 pApp = pRot.Item(iLayer)
                 Exit For
             End If
@@ -899,7 +899,7 @@ ErrorHandler:
         'check for an SBAS layer in the TOC
         For iLayerNum = 0 To pMap.LayerCount - 1
             'check for sbas layer within group layer
-            If pMap.Layer(iLayerNum).GetType Is GetType(IGroupLayer) Then
+            If TypeOf pMap.Layer(iLayerNum) Is IGroupLayer Then
 
                 pGroupLayerCheck = pMap.Layer(iLayerNum)
                 pLayerCount = pGroupLayerCheck

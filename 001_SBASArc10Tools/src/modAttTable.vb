@@ -231,7 +231,7 @@ LocalError:
         pFeatClass = pFeatLayer.FeatureClass
         pTable = pFeatClass
 
-        Call StartEditing(pLayer)
+        Call modAddGraphic2Shape.StartEditing(pLayer)
 
         Dim fldidxAltID, fldidxAltName As Short
         Dim pQFilter As IQueryFilter
@@ -254,7 +254,7 @@ LocalError:
         pCursor.Flush()
         pCursor = Nothing
         ' Reached only without error. On error the edit session is not stopped here.
-        Call StopEditing()
+        Call modAddGraphic2Shape.StopEditing()
 
         Exit Sub
 
@@ -332,7 +332,7 @@ LocalError:
     ''' alternative details.
     ''' </summary>
     Public Sub CreateFeatureAttributes(ByRef strAltID As String, ByRef strType As String, _
-                                       ByVal UseBudget As Boolean, ByVal LayerName As String)
+                                       ByVal UseBudget As Boolean, Optional ByVal LayerName As String = "")
 
         On Error GoTo LocalError
 

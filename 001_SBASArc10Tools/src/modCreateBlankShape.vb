@@ -89,21 +89,21 @@ L1:
         End If
 
         'Create a workspace
-        pWorkspaceFactory = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("A06ADB96-D95C-11D1-AA81-00C04FA33A15"))), ShapefileWorkspaceFactory)
+        pWorkspaceFactory = CType(New ShapefileWorkspaceFactory, ShapefileWorkspaceFactory)
         pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(strFolder, 0)
 
         'Create the Field Columns
-        pFields = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("F94F7535-9FDF-11D0-BEC7-00805F7C4268"))), IFields)
+        pFields = CType(New Fields, IFields)
         pFieldsEdit = pFields
 
         'Create a Geometry field.  Since this is the only Required Field, it will be ignored in all other Fields subs.
-        pField = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("F94F7534-9FDF-11D0-BEC7-00805F7C4268"))), IField)
+        pField = CType(New Field, IField)
         pFieldEdit = pField
         pFieldEdit.Name_2 = "Shape"
         pFieldEdit.Type_2 = esriFieldType.esriFieldTypeGeometry
 
         'Create the Geometric Definition
-        pGeomDef = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("439A0D52-3915-11D1-9CA7-0000F8780619"))), IGeometryDef)
+        pGeomDef = CType(New GeometryDef, IGeometryDef)
         pGeomDefEdit = pGeomDef
 
         'Get the Factory Code of the current Map Projection
@@ -120,9 +120,9 @@ L1:
         With pGeomDefEdit
             .GeometryType_2 = geomType
             If iCode = 0 Then
-                .SpatialReference_2 = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("B286C06B-0879-11D2-AACA-00C04FA33C20"))), UnknownCoordinateSystem)
+                .SpatialReference_2 = CType(New UnknownCoordinateSystem, UnknownCoordinateSystem)
             Else
-                pSpatialRefFact = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("7B5B7020-C4F6-11D1-BC92-0000F875BCCE"))), SpatialReferenceEnvironment)
+                pSpatialRefFact = CType(New SpatialReferenceEnvironment, SpatialReferenceEnvironment)
 
                 'Test if Current Map Projection is Projected or Geographic
                 If TypeOf (pMap.SpatialReference) Is IProjectedCoordinateSystem Then
@@ -275,7 +275,7 @@ L2:
         Try
             Dim pField As ESRI.ArcGIS.Geodatabase.IField
             Dim pFieldEdit As ESRI.ArcGIS.Geodatabase.IFieldEdit
-            pField = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("F94F7534-9FDF-11D0-BEC7-00805F7C4268"))), IField)
+            pField = CType(New Field, IField)
             pFieldEdit = pField
 
             'Populate Column Info for New Column
@@ -451,7 +451,7 @@ L2:
             End If
 
             'Create the shape file in the given folder
-            OType = System.Type.GetTypeFromProgID("esriDataSourcesFile.ShapefileWorkspaceFactory")
+            OType = GetType(ShapefileWorkspaceFactory)
             obj = Activator.CreateInstance(OType)
             pWorkspaceFactory = CType(obj, IWorkspaceFactory)
             pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(sShapeDir, 0)
@@ -640,11 +640,11 @@ L2:
         Dim OType As System.Type
 
         Try
-            OType = System.Type.GetTypeFromProgID("esriDataSourcesFile.ShapefileWorkspaceFactory")
+            OType = GetType(ShapefileWorkspaceFactory)
             obj = Activator.CreateInstance(OType)
             pWorkspaceFactory = CType(obj, IWorkspaceFactory)
             pFeatureWorkspace = CType(pWorkspaceFactory.OpenFromFile(sShapeFileDir, 0), IFeatureWorkspace)
-            pFeatureLayer = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("E663A651-8AAD-11D0-BEC7-00805F7C4268"))), FeatureLayer)
+            pFeatureLayer = CType(New FeatureLayer, FeatureLayer)
             ' Opens the class by name in the folder's shapefile workspace; a missing file raises
             ' and is only reported in a message box.
             pFeatureLayer.FeatureClass = pFeatureWorkspace.OpenFeatureClass(sShapeFile)

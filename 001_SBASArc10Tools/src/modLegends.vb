@@ -3,7 +3,6 @@ Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 Imports ESRI.ArcGIS.Framework
-Imports Microsoft.VisualBasic.PowerPacks.Vs
 Imports ESRI.ArcGIS.Display
 Imports ESRI.ArcGIS.CartoUI
 Imports System.Drawing

@@ -204,7 +204,7 @@ Module modSBASEdit
                         ' touching this cell. This rebuilds the cell's sink and source links
                         ' before the edit dialog opens.
                         For i = 0 To pMap.LayerCount - 1  'cell is not part of a macro, check for same cells in micro layers
-                            If pMap.Layer(i).GetType Is GetType(ESRI.ArcGIS.Carto.IGroupLayer) Then
+                            If TypeOf pMap.Layer(i) Is ESRI.ArcGIS.Carto.IGroupLayer Then
                                 pGroupLayer = pMap.Layer(i)
                                 pCompLayer = pGroupLayer
                                 For j = 0 To pCompLayer.Count - 1
@@ -328,7 +328,7 @@ ErrHandler:
         Dim strAltID As Object = Nothing
 
         For i = 0 To pMap.LayerCount - 1
-            If pMap.Layer(i).GetType Is GetType(ESRI.ArcGIS.Carto.IGroupLayer) Then
+            If TypeOf pMap.Layer(i) Is ESRI.ArcGIS.Carto.IGroupLayer Then
                 pLayer = pMap.Layer(i)
                 fltClass = pLayer
                 For p = 0 To fltClass.count - 1
@@ -395,7 +395,7 @@ ErrHandler:
         Dim strAltID As String = theAlternative.Id
 
         For i = 0 To pMap.LayerCount - 1
-            If pMap.Layer(i).GetType Is GetType(ESRI.ArcGIS.Carto.IGroupLayer) Then
+            If TypeOf pMap.Layer(i) Is ESRI.ArcGIS.Carto.IGroupLayer Then
                 pGroupLayer = pMap.Layer(i)
                 pCompositeLayer = pGroupLayer
                 For j = 0 To pCompositeLayer.Count - 1
@@ -650,7 +650,7 @@ ErrHandler:
         If result = 1 Then
             QValue = theAlternative.GetFlux(strFluxid).Qvalue
             pFeature.Value(pFeatCur.FindField(singletonSBAS.QValFld)) = QValue
-            Call StartEditing(pDoc.SelectedLayer)
+            Call modAddGraphic2Shape.StartEditing(pDoc.SelectedLayer)
             pFeature.Store()
             pEditor.StopEditing(True)   'saves old value for entry in Layer Edits table later...need to save before store of new value
             Call EditFluxLinks(theAlternative, theFlux, pFeature)
@@ -693,7 +693,7 @@ ErrHandler:
 
         For i = 0 To pMap.LayerCount - 1
             pLayer = pMap.Layer(i)
-            If pLayer.GetType Is GetType(ESRI.ArcGIS.Carto.IGroupLayer) Then
+            If TypeOf pLayer Is ESRI.ArcGIS.Carto.IGroupLayer Then
                 pGLayer = pLayer
                 pCLayer = pGLayer
                 For j = 0 To pCLayer.Count - 1

@@ -111,8 +111,8 @@ L0:
         For j As Short = 0 To pMap.LayerCount - 1
             pLayer = pMap.Layer(j)
             ' The scan stops at the first raster layer; layers after it are not examined.
-            If pLayer.GetType Is GetType(IRasterLayer) Then Exit For
-            If pLayer.GetType Is GetType(IGroupLayer) Then
+            If TypeOf pLayer Is IRasterLayer Then Exit For
+            If TypeOf pLayer Is IGroupLayer Then
                 Dim iCompositeLayer As IGroupLayer = CType(pLayer, IGroupLayer)
                 Dim iSecCompositeLayer As ICompositeLayer = CType(iCompositeLayer, ICompositeLayer)
                 Dim pILayer As ILayer
@@ -185,7 +185,7 @@ L0:
         ' Takes the first ArcMap application in the running object table. If none is found, pApp
         ' keeps the value an earlier call left in it.
         For i = 0 To pAppROT.Count - 1
-            If pAppROT.Item(i).GetType Is GetType(IMxApplication) Then
+            If TypeOf pAppROT.Item(i) Is IMxApplication Then
                 pApp = pAppROT.Item(i)
 
                 Exit For
@@ -268,7 +268,7 @@ L0:
             Dim pLineFeature As IFeature = pCellFeature
             For l As Short = 0 To pMap.LayerCount - 1
                 pLayer = pMap.Layer(l)
-                If pLayer.GetType Is GetType(IGroupLayer) Then
+                If TypeOf pLayer Is IGroupLayer Then
 
                     Dim iCompositeLayer As IGroupLayer = CType(pLayer, IGroupLayer)
                     Dim iSecCompositeLayer As ICompositeLayer = CType(iCompositeLayer, ICompositeLayer)
@@ -496,7 +496,7 @@ L0:
         pDoc = pApp.Document
         pMap = pDoc.FocusMap
         pLayer = pMap(LayerLoc)
-        If pLayer.GetType Is GetType(IGroupLayer) Then
+        If TypeOf pLayer Is IGroupLayer Then
             glayer = pDoc.FocusMap(LayerLoc)
             compositelayer = glayer
             For i = 0 To compositelayer.Count - 1
@@ -570,7 +570,7 @@ L0:
 
         For j As Short = 0 To pMap.LayerCount - 1
             pLayer = pMap.Layer(j)
-            If pLayer.GetType Is GetType(IGroupLayer) Then
+            If TypeOf pLayer Is IGroupLayer Then
 
                 Dim iCompositeLayer As IGroupLayer = CType(pLayer, IGroupLayer)
                 Dim iSecCompositeLayer As ICompositeLayer = CType(iCompositeLayer, ICompositeLayer)
@@ -644,7 +644,7 @@ L0:
         For j As Short = 0 To pMap.LayerCount - 1
             pLayer = pMap.Layer(j)
 
-            If pLayer.GetType Is GetType(IGroupLayer) Then
+            If TypeOf pLayer Is IGroupLayer Then
 
                 Dim iCompositeLayer As IGroupLayer = CType(pLayer, IGroupLayer)
                 Dim iSecCompositeLayer As ICompositeLayer = CType(iCompositeLayer, ICompositeLayer)
@@ -724,7 +724,7 @@ L0:
 
         For j As Short = 0 To pMap.LayerCount - 1
             pLayer = pMap.Layer(j)
-            If pLayer.GetType Is GetType(IGroupLayer) Then
+            If TypeOf pLayer Is IGroupLayer Then
                 j = 0
 
                 Dim iCompositeLayer As IGroupLayer = CType(pLayer, IGroupLayer)
