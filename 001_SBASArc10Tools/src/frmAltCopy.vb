@@ -128,9 +128,9 @@ Friend Class frmAltCopy
 								CellID = pAlternative.CreateFlux(strFeatName, True) 'Add Flux
 								ArrowAtEnd(pFeatureLayer)
 							End If
-							'Reset the QID field
+							'Set the ID field to the new cell or flux
 							Try
-								pFeature.Value(GetFieldID(singletonSBAS.IDFld, pFeatureCursor)) = 0 'SBAS ID
+								pFeature.Value(GetFieldID(singletonSBAS.IDFld, pFeatureCursor)) = CellID 'SBAS ID
 							Catch ex As Exception
 								ErrorHandling.WriteErrorMsg(Err.Number, Err.Description, "Feature.value() set error")
 							End Try

@@ -270,14 +270,15 @@ ErrorHandler:
             ReDim Preserve strAltArray(0)
         Else
             i = strAltArray(UBound(strAltArray)).RecCount
-            ReDim Preserve strAltArray(i + 1)
+            ReDim Preserve strAltArray(i)
         End If
 
         'Check to see if alternative ID is in the array
-        'if it is, then exit
+        'if it is, then drop the slot added above and exit
         For i = 0 To UBound(strAltArray)
             strID = strAltArray(i).ID
             If strID = AlternativeID Then
+                If i < UBound(strAltArray) Then ReDim Preserve strAltArray(UBound(strAltArray) - 1)
                 Exit Sub
             End If
         Next
@@ -380,7 +381,7 @@ ErrorHandler:
         If UBound(strAltArray) = 0 And LBound(strAltArray) = 0 And strAltArray(0).RecCount = 0 Then
             ReDim Preserve strAltArray(0)
         Else
-            ReDim Preserve strAltArray(iRecNum + 1)
+            ReDim Preserve strAltArray(iRecNum)
         End If
 
         For iCount2 = 0 To UBound(strAltArray)
@@ -830,7 +831,7 @@ ErrorHandler:
         'check to make sure a file path is given
         If Len(strFilePath) = 0 Then
             MsgBox("Select *.sbd file to save.")
-            Resume Next
+            Exit Sub
         End If
 
         strFilePath_Final = strFilePath

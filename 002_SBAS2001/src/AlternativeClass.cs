@@ -13,7 +13,7 @@ namespace SBAS2001 {
 	[Guid("C18D18D4-F129-4BA1-87F6-E73878AB5B30")]
 	[ClassInterface(ClassInterfaceType.None)]
 	[ComImport()]
-	public class AlternativeClass : _Alternative, Alternative {
+	public partial class AlternativeClass : _Alternative, Alternative {
 
 		#region class methods
 

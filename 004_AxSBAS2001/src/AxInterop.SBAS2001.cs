@@ -14,7 +14,7 @@ namespace AxSBAS2001
     [System.Windows.Forms.AxHost.ClsidAttribute("{a411599e-7919-4254-8873-4de951ac207c}")]
     [System.ComponentModel.DefaultEvent("FormCellPropsApplied")]
     [System.ComponentModel.DesignTimeVisibleAttribute(true)]
-    public class AxSBAS2001Ctrl : System.Windows.Forms.AxHost
+    public partial class AxSBAS2001Ctrl : System.Windows.Forms.AxHost
     {
         /// <summary>
         /// Typed interface onto the live control; it stays null until AttachInterfaces has run, so
