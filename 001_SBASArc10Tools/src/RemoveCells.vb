@@ -119,6 +119,7 @@ Public Class RemoveCells
         pSelectionSet.Search(Nothing, False, pCursor)
         pRow = pCursor.NextRow
         Dim pAlt As SBAS2001.Alternative = Nothing
+        Dim bDelete As Boolean = False
 
         uid = New ESRI.ArcGIS.esriSystem.UID
         uid.Value = "esriEditor.Editor"
@@ -159,12 +160,12 @@ Public Class RemoveCells
                         Return
                     End If
                     Try
-                        ' A failure here is only reported; the feature is still deleted below.
+                        ' A failure here is only reported; the feature is still deleted after the loop.
                         pAlt.RemoveCell(sID)
                     Catch ex As Exception
                         MsgBox(Err.Number & "  " & Err.Description & ", unable to remove cell")
                     End Try
-                    Call DeleteSelectedFeatures(pLayer.Name)
+                    bDelete = True
                 ElseIf pFeat.Shape.GeometryType = esriGeometryType.esriGeometryPolyline Then
                     If Not pEdit.EditState = ESRI.ArcGIS.Editor.esriEditState.esriStateEditing Then
                         MsgBox("An Edit session must be started, before a cell can be removed.", _
@@ -176,7 +177,7 @@ Public Class RemoveCells
                     Catch ex As Exception
                         MsgBox(Err.Number & "  " & Err.Description & ", unable to remove flux")
                     End Try
-                    Call DeleteSelectedFeatures(pLayer.Name)
+                    bDelete = True
                 Else
                     ' Any geometry other than polygon or polyline stops the run.
                     MsgBox("Selected layer is not a flux or cell.  Cannot Delete.")
@@ -185,6 +186,7 @@ Public Class RemoveCells
             End If
             pRow = pCursor.NextRow
         Loop
+        If bDelete Then Call DeleteSelectedFeatures(pLayer.Name)
         pCursor.Flush()
         pCursor = Nothing
         pfeatCursor.Flush()

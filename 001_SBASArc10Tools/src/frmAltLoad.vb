@@ -34,14 +34,14 @@ Friend Class frmAltLoad
         MyAlt = singletonSBAS.SBAS.GetAlternative(sID)
         ' Keeps the label from before the suffixes for the message shown to the user.
         Dim oldName As String = MyAlt.Label
-        ' Each pass appends to the already suffixed label, so "Base" becomes "Base_1", then
-        ' "Base_1_2". After ten passes the last label is kept whether or not it is still a
-        ' duplicate.
+        ' A label already in the list gets suffixes, each appended to the last, so "Base" becomes
+        ' "Base_1", then "Base_1_2". After ten passes the last label is kept whether or not it is
+        ' still a duplicate.
         For i = 1 To 10
-            MyAlt.Label = MyAlt.Label & "_" & i
             If Not CheckDupAlt(MyAlt.Label) = True Then
                 Exit For
             End If
+            MyAlt.Label = MyAlt.Label & "_" & i
         Next
 
         LoadAltArray(MyAlt.Id, MyAlt.Label)

@@ -127,7 +127,7 @@ ErrSave:
         Dim pGroupLayer As IGroupLayer
         Dim pCompositeLayer As ICompositeLayer
 
-        singletonSBAS.InitDefaultFeatureClassAttributes()
+        singletonSBAS.SetDefaultAttributes()
 
         'get the hook to the SBAS application
         singletonSBAS.SetAppHooksViaAppROT()

@@ -130,7 +130,7 @@ Friend Class frmRemoveMacro
                 theAlternative = singletonSBAS.SBAS.SetCurrentAlternative(strAltID1)
 
                 While Not pRow Is Nothing
-                    strCellID1 = modSBASGetValues.GetLayerID(pLayer, singletonSBAS.IDFld)
+                    strCellID1 = pRow.Value(pCursor.FindField(singletonSBAS.IDFld))
 
                     ' RemoveCell runs once for every row in the layer's table.
                     theAlternative.RemoveCell(strCellID1)

@@ -88,6 +88,7 @@ namespace ArcMap
             {
                 tocDirty = false;
                 toc.BeginUpdate();
+                toc.SelectedNode = null;   // else Clear selects the next layer's node, and so that layer
                 toc.Nodes.Clear();
                 selectedNode = null;
                 for (int i = 0; i < host.Map.LayerCount; i++) toc.Nodes.Add(Node(host.Map[i]));

@@ -48,6 +48,7 @@ Public Module Startup
             f.Close()
         Next
         Host.ClearSelection()
+        Host.SelectLayer(Nothing)
         While Host.Map.LayerCount > 0
             Host.Map.DeleteLayer(Host.Map.Layer(0))
         End While
