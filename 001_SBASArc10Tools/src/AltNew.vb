@@ -30,11 +30,7 @@ Public Class AltNew
     Protected Overrides Sub OnClick()
         MyBase.OnClick()
 
-        Call CreateAlternative()
-
-        ' Success is judged by the total count of alternatives, so one loaded before this click
-        ' also produces the success message.
-        If singletonSBAS.SBAS.GetNumberAlternatives > 0 Then
+        If Not CreateAlternative() Is Nothing Then
             MsgBox("Alternative successfully created.", MsgBoxStyle.Information, "New Alternative")
         Else
             MsgBox("Alternative creation failed.", MsgBoxStyle.Information, "New Alternative")

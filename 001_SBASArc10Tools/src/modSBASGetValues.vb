@@ -660,7 +660,7 @@ L0:
                         pSFilt = New SpatialFilter
                         pSFilt.WhereClause = singletonSBAS.AltIDFld & "='" & Replace(strAltID, "'", "''") & "'"
                         pCursor = pTable.Search(pSFilt, False)
-                        If Not pCursor Is Nothing Then
+                        If Not pCursor.NextRow Is Nothing Then
                             ' The index returned is that of the top-level entry, so a match inside
                             ' a group yields the group's position.
                             GetLayerIDbyAltID = j
@@ -676,7 +676,7 @@ L0:
                     pSFilt = New SpatialFilter
                     pSFilt.WhereClause = singletonSBAS.AltIDFld & "='" & Replace(strAltID, "'", "''") & "'"
                     pCursor = pTable.Search(pSFilt, False)
-                    If Not pCursor Is Nothing Then
+                    If Not pCursor.NextRow Is Nothing Then
                         GetLayerIDbyAltID = j
                         Exit For
                     End If

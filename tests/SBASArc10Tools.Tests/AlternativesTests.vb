@@ -51,6 +51,7 @@ Public Class AlternativesTests
         Click(Of AltNew)(Dialogs.Type("ALTA"))
         Click(Of AltNew)(Dialogs.Type(""))
         Assert.Contains("Creation of an Alternative cancelled by user.", Dialogs.Seen)
+        Assert.Equal("Alternative creation failed.", Dialogs.Seen.Last())
         Click(Of AltNew)(Dialogs.Type("ALTA"), Dialogs.Type("ALTB"))
         Assert.Contains(Dialogs.Seen, Function(m) m.StartsWith("Alternative Name already exists."))
         Assert.Equal({"ALTA", "ALTB"}, Names())
@@ -161,6 +162,31 @@ Public Class AlternativesTests
         Assert.All(cells.Concat(fluxes), Sub(r) Assert.Equal({copy.Id, "ALTCOPY"}, {r.Attributes("ALT_ID"), r.Attributes("ALT_NAME")}))
         Assert.All(cells, Sub(r) Assert.Equal(CStr(r.Attributes("NAME")).Trim(), copy.GetCell(CStr(r.Attributes("ID"))).Label))
         Assert.All(fluxes, Sub(r) Assert.Equal(CStr(r.Attributes("NAME")).Trim(), copy.GetFlux(CStr(r.Attributes("ID"))).Label))
+    End Sub
+
+    <Fact>
+    Public Sub SaveFormShowsTheFileOfTheChosenAlternativesLayersWhateverTheirOrder()
+        Dim folder = SavedLayers()
+        Click(Of AltCopy)()
+        Dim copy = Dialogs.OpenForm(Of frmAltCopy)()
+        copy.cmbAlts.SelectedItem = "ALT"
+        Dialogs.Answer(Dialogs.Type("ALTC"))
+        copy.btnCopy.PerformClick()
+        For Each order In {"ALTC group on top", "ALT's layers on top"}
+            Click(Of AltSave)()
+            Dim form = Dialogs.OpenForm(Of frmAltSave)()
+            form.cmbAlt.SelectedItem = "ALT"
+            Assert.Equal(folder & "/ALT.sbd", form.tbFile.Text)
+            form.tbFile.Text = "KEPT"
+            form.cmbAlt.SelectedItem = "ALTC"
+            Assert.Equal("KEPT", form.tbFile.Text)
+            form.Close()
+            For Each name In {"CELLS", "FLUXES"}
+                Dim layer = Enumerable.Range(0, Host.Map.LayerCount).Select(Function(i) Host.Map.Layer(i)).Single(Function(x) x.Name.StartsWith(name))
+                Host.Map.DeleteLayer(layer)
+                Host.Map.AddLayer(layer)
+            Next
+        Next
     End Sub
 
     <Fact>
