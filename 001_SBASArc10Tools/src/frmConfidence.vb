@@ -234,7 +234,7 @@ skip:
     End Sub
 
     Private Sub lstValues_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstValues.SelectedIndexChanged
-        Debug.WriteLine(lstValues.SelectedItems.Item(0).Text, "Selected")
+        Debug.WriteLine(lstValues.Text, "Selected")
 
         'When you select an item in the list, get the attributes and query the corresponding feature.
         Dim listItem As ListViewItem, strObj As Object, whereClauseName As String, nSelected As Integer
@@ -245,7 +245,7 @@ skip:
             ' The indices 0 to 3 follow the Controls.Add order in the designer (High, Medium, Low,
             ' No Data). Reordering those adds changes which rating gets checked.
             CType(ConfidenceGroup.Controls.Item(3), RadioButton).Checked = True
-            listItem = CType(lstValues.Items(3), ListViewItem)
+            Exit Sub
         Else
             listItem = CType(lstValues.SelectedItem, ListViewItem)
             strObj = listItem.Tag

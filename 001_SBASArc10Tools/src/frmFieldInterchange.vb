@@ -81,10 +81,11 @@ Friend Class frmFieldInterchange
                 'search for and identify feature layers within the grouping layer
                 For FeatIndex = 0 To pCompositeLayer.Count - 1
                     pLayer = pCompositeLayer.Layer(FeatIndex)
-                    pFeatLayer = CType(pLayer, ESRI.ArcGIS.Carto.IFeatureLayer)
+                    pFeatLayer = TryCast(pLayer, ESRI.ArcGIS.Carto.IFeatureLayer)
+                    If pLayer.Name = cmbCell.Text Or pLayer.Name = cmbFlux.Text Then Exit For
                 Next
             Else
-                pFeatLayer = CType(pLayer, ESRI.ArcGIS.Carto.IFeatureLayer)
+                pFeatLayer = TryCast(pLayer, ESRI.ArcGIS.Carto.IFeatureLayer)
             End If
             'if the layer is a feature layer
             If Not pFeatLayer Is Nothing Then
@@ -95,7 +96,14 @@ Friend Class frmFieldInterchange
                 pTable = pFeatClass
                 'if the feature layer is the selected cell layer from the combobox
                 'if the feature layer is the selected flux layer from the combobox
-                If pMap.Layer(intFeatLayer).Name = cmbCell.Text Then
+                If pLayer.Name = cmbCell.Text Then
+                    cmbAltName.Items.Clear()
+                    cmbAltID.Items.Clear()
+                    cmbFeatID.Items.Clear()
+                    cmbFeatName.Items.Clear()
+                    cmbConfidence.Items.Clear()
+                    cmbResidual.Items.Clear()
+                    cmbSBASFile.Items.Clear()
                     For FieldIndex = 0 To pTable.Fields.FieldCount - 1
                         cmbAltName.Items.Add(pTable.Fields.Field(FieldIndex).Name)
                         cmbAltID.Items.Add(pTable.Fields.Field(FieldIndex).Name)
@@ -121,7 +129,8 @@ Friend Class frmFieldInterchange
                             cmbSBASFile.Text = singletonSBAS.SBASFld
                         End If
                     Next
-                ElseIf pMap.Layer(intFeatLayer).Name = cmbFlux.Text Then
+                ElseIf pLayer.Name = cmbFlux.Text Then
+                    cmbQValue.Items.Clear()
                     For FieldIndex = 0 To pTable.Fields.FieldCount - 1
                         ' The QValue text is set before the field is added to the list. Its Text
                         ' can be set even when the field is not yet an item.

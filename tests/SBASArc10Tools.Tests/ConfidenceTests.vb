@@ -55,6 +55,9 @@ Public Class ConfidenceTests
         Dim picked As ESRI.ArcGIS.Geodatabase.ICursor = Nothing
         DirectCast(south, IFeatureSelection).SelectionSet.Search(Nothing, False, picked)
         Assert.Equal("SOUTH_1", picked.NextRow().Value(picked.FindField("NAME")))
+
+        frm.lstValues.SelectedIndex = -1   ' as when the list is cleared: No Data is shown
+        Assert.True(frm._optConf_3.Checked)
     End Sub
 
     <Fact>
@@ -161,5 +164,21 @@ Public Class ConfidenceTests
         Click(Of AltLoad)()
         Assert.Equal("Alternative: FIELDALT, from " & sbd & vbNewLine & "has successfully loaded for layer: CELLS.", Dialogs.Seen.Single())
         Assert.Equal("FIELDALT", Singleton.SBAS.GetAlternative(altId).Label)
+    End Sub
+
+    <Fact>
+    Public Sub FieldInterchangeLoadsTheFieldsOfACellLayerInAGroupOnceHoweverOftenItIsPicked()
+        Dim folder = DataFolder()
+        Host.AddData({SbdPathLayer(IO.Path.Combine(folder, "CELLS.shp"), WestCell, "{1}", IO.Path.Combine(folder, "X.SBD"), "RESIDUAL")})
+        Dim cells = Host.Map.Layer(0), group As New GroupLayer With {.Name = "GROUP"}
+        Host.Map.DeleteLayer(cells) : group.Add(New GroupLayer With {.Name = "INNER"}) : group.Add(cells) : Host.Map.AddLayer(group)
+
+        Click(Of AltLoad)()
+        Dim frm = Dialogs.OpenForm(Of frmFieldInterchange)()
+        frm.cmbCell.SelectedItem = "CELLS"
+        frm.cmbCell.SelectedIndex = -1
+        frm.cmbCell.SelectedItem = "CELLS"
+        Assert.Equal(1, frm.cmbSBASFile.Items.Cast(Of String)().Count(Function(n) n = "SBD_PATH"))
+        Assert.Equal(1, frm.cmbFeatName.Items.Cast(Of String)().Count(Function(n) n = "NAME"))
     End Sub
 End Class
