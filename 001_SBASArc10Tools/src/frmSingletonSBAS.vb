@@ -437,7 +437,7 @@ Public Class frmSingletonSBAS
       Return pMD
    End Function
 
-   Function GetMxApplicationFromArcMap(ByVal application As ESRI.ArcGIS.Framework.IApplication) As ESRI.ArcGIS.Carto.IMap
+   Function GetMxApplicationFromArcMap(ByVal application As ESRI.ArcGIS.Framework.IApplication) As ESRI.ArcGIS.ArcMapUI.IMxApplication
 
       If application Is Nothing Then Return Nothing
       If Not (TypeOf application Is ESRI.ArcGIS.ArcMapUI.IMxApplication) Then Return Nothing

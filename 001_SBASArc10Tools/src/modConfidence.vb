@@ -112,10 +112,11 @@ Module modConfidence
             pGeoFeatLayer.DisplayAnnotation = False
             ' This passes the top-level index i, which for a sublayer is the index of its group.
             ApplyConfidenceLegend(CShort(i))
-            ' This leaves only the inner loop, so the outer scan still goes on to later layers.
             Exit For
           End If
         Next k
+        ' A match in the group ends the outer scan too.
+        If pLayer Is exLayer Then Exit For
       ElseIf pMap.Layer(i).Name = sCellLayer Then
         pLayer = pMap.Layer(i)
         pGeoFeatLayer = CType(pLayer, IGeoFeatureLayer)

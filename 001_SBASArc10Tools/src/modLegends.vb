@@ -580,7 +580,7 @@ L0:
 
         Dim pPSGallery As ESRI.ArcGIS.CartoUI.IRendererPropertyPage
 
-        pPSGallery = New ESRI.ArcGIS.CartoUI.GraduatedColorPropertyPage()
+        pPSGallery = New ESRI.ArcGIS.CartoUI.UniqueValuePropertyPage()
 
         pGeoFLayer.RendererPropertyPageClassID = pPSGallery.ClassID
 

@@ -12,4 +12,9 @@ namespace ESRI.ArcGIS.CartoUI
     {
         public UID ClassID => new UID { Value = "esriCartoUI.GraduatedColorPropertyPage" };
     }
+
+    public class UniqueValuePropertyPage : IRendererPropertyPage
+    {
+        public UID ClassID => new UID { Value = "esriCartoUI.UniqueValuePropertyPage" };
+    }
 }
