@@ -98,7 +98,7 @@ Public Class AltNew
                             pFeature = pFeatCursor.NextFeature
                             pFields = pFeatClass.Fields
                             index = pFeatCursor.FindField(singletonSBAS.AltNameFld)
-                            If index = 0 Then
+                            If index = -1 Then
                                 index = pFeatCursor.FindField(singletonSBAS.AltNameFldPC)
                             End If
                             CurrENTAltName = pFeature.Value(index) 'name of named Alt
@@ -139,7 +139,7 @@ Public Class AltNew
                             ' skipped without loading.
                             pFields = pFeatClass.Fields
                             index = pFeatCursor.FindField(singletonSBAS.AltNameFld)
-                            If index = 0 Then
+                            If index = -1 Then
                                 index = pFeatCursor.FindField(singletonSBAS.AltNameFldPC)
                             End If
                             CurrENTAltName = pFeature.Value(index) 'name of named Alt

@@ -55,6 +55,7 @@ Friend Class frmAltCopy
 				' Only two layers are copied, the cell layer and the flux layer; later passes do
 				' nothing.
 				If CopyCount < 2 Then
+					pLayer = Nothing
 					If TypeOf pMap.Layer(lyrIdx) Is ESRI.ArcGIS.Carto.IGroupLayer Then
 						pGroupLayer = pMap.Layer(lyrIdx)
 						pCompositeLayer = pGroupLayer

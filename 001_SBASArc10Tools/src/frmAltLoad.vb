@@ -34,14 +34,13 @@ Friend Class frmAltLoad
         MyAlt = singletonSBAS.SBAS.GetAlternative(sID)
         ' Keeps the label from before the suffixes for the message shown to the user.
         Dim oldName As String = MyAlt.Label
-        ' A label already in the list gets suffixes, each appended to the last, so "Base" becomes
-        ' "Base_1", then "Base_1_2". After ten passes the last label is kept whether or not it is
-        ' still a duplicate.
+        ' A label already in the list gets a suffix on the old label, so "Base" becomes "Base_1",
+        ' then "Base_2". A label still a duplicate after ten passes is renamed by LoadAltArray.
         For i = 1 To 10
             If Not CheckDupAlt(MyAlt.Label) = True Then
                 Exit For
             End If
-            MyAlt.Label = MyAlt.Label & "_" & i
+            MyAlt.Label = oldName & "_" & i
         Next
 
         LoadAltArray(MyAlt.Id, MyAlt.Label)
@@ -79,11 +78,9 @@ ErrorHandler:
         'Set Filter
         With CommonDialog1Open
             .Filter = Filt
-            .ShowDialog()
+            If .ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         End With
 
-        ' The dialog result is not checked, so Cancel still copies FileName here and enables
-        ' Apply.
         tbFile.Text = CommonDialog1Open.FileName
         btnApply.Enabled = True
 

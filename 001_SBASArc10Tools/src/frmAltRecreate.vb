@@ -88,7 +88,7 @@ Friend Class frmAltRecreate
         'Do Recreate
         If strNewAlt <> "" Then
             ' blnIgnoreCandidateSites is never assigned here, so this always passes False.
-            strAltID = singletonSBAS.SBAS.CreateAlternative(strNewAlt, blnIgnoreCandidateSites)
+            If optAltExisting.Checked = True Then strAltID = GetIDofAlt(strNewAlt) Else strAltID = singletonSBAS.SBAS.CreateAlternative(strNewAlt, blnIgnoreCandidateSites)
             pNewAlt = singletonSBAS.SBAS.SetCurrentAlternative(strAltID)
             LoadAltArray(strAltID, strNewAlt)
             pFeatClass = pFtrLayer.FeatureClass
@@ -124,7 +124,7 @@ Friend Class frmAltRecreate
                                 Else
                                     intNameFld = GetFieldID(singletonSBAS.NameFld, pCursor)
                                     If intNameFld = 0 Then
-                                        singletonSBAS.NameFld = "Alt_Name"
+                                        singletonSBAS.NameFld = "Name"
                                     Else
                                         intNameFld = GetFieldID(singletonSBAS.IDFld, pCursor)
                                         If intNameFld = 0 Then
@@ -147,7 +147,7 @@ Friend Class frmAltRecreate
                 pFeature(GetFieldID(singletonSBAS.SBASFld, pCursor)) = ""
                 pFeature(GetFieldID(singletonSBAS.AltNameFld, pCursor)) = strNewAlt
                 pFeature(GetFieldID(singletonSBAS.AltIDFld, pCursor)) = strAltID
-                strTmpCellName = pFeature(GetFieldID(singletonSBAS.NameFld, pCursor))
+                strTmpCellName = pFeature(GetFieldID(singletonSBAS.NameFld, pCursor)) & ""
                 ' GeometryType 4 is a polygon and 3 is a polyline in ArcObjects, so polygons
                 ' become cells and polylines become fluxes. Features of any other type get
                 ' neither.
@@ -213,6 +213,7 @@ ErrHandler:
             ' The button is enabled only when the layer already carries an alternative name.
             ' Otherwise it waits for an option to be checked.
             Me.cmdRecreate.Enabled = True
+        End If
 
             'Populate the existing alternatives
             If singletonSBAS.SBAS.GetNumberAlternatives > 0 Then
@@ -228,7 +229,6 @@ ErrHandler:
                 Me.cmbAlts.Enabled = False
             End If
 4:
-        End If
 
         Exit Sub
 ErrHandler:

@@ -47,11 +47,10 @@ Friend Class frmAltSave
         Dim strFilter As String
         strFilter = "SBAS Files (*.sbd)"
         strFilter = (strFilter & "|*.sbd")
-        ' FileName is preset to the alternative name, and it is what tbFile receives if the dialog
-        ' is cancelled.
+        ' FileName is preset to the alternative name; a cancelled dialog leaves tbFile as it was.
         Me.CommonDialog1Save.FileName = Me.cmbAlt.Text
         Me.CommonDialog1Save.Filter = strFilter
-        Me.CommonDialog1Save.ShowDialog()
+        If Me.CommonDialog1Save.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         Me.tbFile.Text = Me.CommonDialog1Save.FileName
 

@@ -673,7 +673,6 @@ ErrorHandler:
                     iFieldLoc2 = pFCursor.FindField(singletonSBAS.AltNameFld)
 
                     iField = pFCursor.FindField(singletonSBAS.SBASFld)
-                    MsgBox("new stuff")
 
                     Do While pFeat IsNot Nothing
                         pFeat.Value(iFieldLoc) = strAltID
@@ -719,11 +718,10 @@ ErrorHandler:
                         pFeat = pFCursor.NextFeature()
                     Loop
 
+                    'clean up
+                    pFCursor.Flush()
 
                 End If
-
-                'clean up
-                pFCursor.Flush()
 
 
             Next iSubLayerID
@@ -763,7 +761,6 @@ ErrorHandler:
         iFieldLoc = pResultsCursor.FindField(singletonSBAS.IDFld)
 
         Do While pFeat IsNot Nothing
-            MsgBox(theAlternative.Label)
             'determine id of flux
             strID = pFeat.Value(iFieldLoc)
 
@@ -773,14 +770,11 @@ ErrorHandler:
 
                 'first, flux value
 
-                MsgBox("3")
-
                 dValue = theAlternative.GetFlux(strID).Qvalue
                 iValueLoc = pResultsCursor.FindField(singletonSBAS.QValFld)
 
             ElseIf pFeatClass.ShapeType = esriGeometryType.esriGeometryPolygon Then
                 pCell = theAlternative.GetCell(strID)
-                MsgBox(theAlternative.Label)
                 dValue = pCell.Residual
                 iValueLoc = pResultsCursor.FindField(singletonSBAS.ResidualFld)
             End If
@@ -862,6 +856,10 @@ ErrorHandler:
         End If
 
         bolSaveStatus = singletonSBAS.SBAS.SaveData(strFileName)
+        If bolSaveStatus = False Then
+            MsgBox("Alternative not saved.  The file " & strFileName & " could not be written.", MsgBoxStyle.Critical, "Alternative")
+            Exit Sub
+        End If
 
         'Edit SBAS file path
         EditSBASFileAttribute(strAltID2, strFileName)
@@ -929,7 +927,7 @@ ErrorHandler:
                             pFields = pFClass.Fields
 
                             i = pFCursor.FindField(singletonSBAS.AltNameFld)
-                            If i = 0 Then
+                            If i = -1 Then
                                 i = pFCursor.FindField(singletonSBAS.AltNameFldPC)
                             End If
                             strAltName = pFeat.Value(i)
@@ -973,7 +971,7 @@ ErrorHandler:
                         pFields = pFClass.Fields
 
                         i = pFCursor.FindField(singletonSBAS.AltNameFld)
-                        If i = 0 Then
+                        If i = -1 Then
                             i = pFCursor.FindField(singletonSBAS.AltNameFldPC)
                         End If
                         strAltName = pFeat.Value(i)

@@ -73,6 +73,23 @@ Public Class AlternativesTests
     End Sub
 
     <Fact>
+    Public Sub SaveBrowseCancelledKeepsThePathAndASaveThatFailsSaysSoAndLeavesTheLayers()
+        Dim folder = DataFolder()
+        Budget.Cells(folder, "CELLS", A)
+        Click(Of AltSave)()
+        Dim form = Dialogs.OpenForm(Of frmAltSave)()
+        form.cmbAlt.Text = "ALT"
+        form.tbFile.Text = folder & "/NOFOLDER/ALT.sbd"
+        Dialogs.Answer(Dialogs.Press("Cancel"))
+        form.cmdBrowse.PerformClick()
+        Assert.Equal(folder & "/NOFOLDER/ALT.sbd", form.tbFile.Text)
+        form.btnSave.PerformClick()
+        Assert.Contains(Dialogs.Seen, Function(m) m.StartsWith("Alternative not saved."))
+        Assert.Equal("", CStr(Rows(folder, "CELLS").Single().Attributes("SBAS_FILE")).Trim())
+        Assert.Equal("", Singleton.SaveAltPathFileName)
+    End Sub
+
+    <Fact>
     Public Sub SaveWithNoPathSaysSoAloneAndCancelSaysTheAlternativeWasNotSaved()
         Click(Of AltNew)(Dialogs.Type("ALTA"))
         Click(Of AltSave)()
@@ -146,6 +163,10 @@ Public Class AlternativesTests
     <Fact>
     Public Sub CopyAlternativeCopiesBothLayersIntoAGroupOfTheNewAlternativeLinkedToItsNewCellsAndFluxes()
         Dim folder = SavedLayers()
+        Click(Of AltNew)(Dialogs.Type("ALTB"))
+        Budget.Cells(folder, "OTHER", A)
+        Dim fluxLayer = Host.Map.Layer(1)
+        Host.Map.DeleteLayer(fluxLayer) : Host.Map.AddLayer(fluxLayer)   ' another alternative's layer between FLUXES and CELLS
         Click(Of AltCopy)()
         Dim form = Dialogs.OpenForm(Of frmAltCopy)()
         form.cmbAlts.SelectedItem = "ALT"
@@ -187,6 +208,58 @@ Public Class AlternativesTests
                 Host.Map.AddLayer(layer)
             Next
         Next
+    End Sub
+
+    <Fact>
+    Public Sub LoadAlternativeWithTheAltNameFieldSetToOneTheLayersLackTakesTheNameFromAlt_Name()
+        SavedLayers()
+        Try
+            Singleton.WriteAttributeValues("ALTNAME", "ALT_ID", "ID", "NAME", "CONFIDENCE", "RESIDUAL", "SBAS_FILE", "QVALUE")
+            Click(Of AltLoad)()
+            Command(Of AltNew)().FindSBASLayer_LoadAlt(Host.Map)
+            Assert.DoesNotContain(Dialogs.Seen, Function(m) m.EndsWith("FindSBASLayer_LoadAlt"))
+            Assert.Equal({"ALT"}, Names())
+        Finally
+            Singleton.InitDefaultFeatureClassAttributes()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ApplyingAnAlternativeToALayerBelowTheFirstAndRestoringItsValuesWorkWithoutAsking()
+        Dim folder = SavedLayers()
+        Click(Of AltNew)(Dialogs.Type("ALTB"))
+        Dim altB = Singleton.SBAS.GetAlternative(modAlternatives.GetIDofAlt("ALTB"))
+        Dialogs.Seen.Clear()
+        Assert.True(modAlternatives.ApplyAlttoLayers_TBD(altB, "CELLS (Littoral Cell)"))
+        Assert.All(Rows(folder, "CELLS"), Sub(r) Assert.Equal({altB.Id, "ALTB", CStr(r.Attributes("NAME")).Trim()}, {r.Attributes("ALT_ID"), r.Attributes("ALT_NAME"), altB.GetCell(CStr(r.Attributes("ID"))).Label}))
+
+        Dim cells = DirectCast(Host.Map.Layer(1), IFeatureLayer).FeatureClass
+        Dim cursor = cells.Search(Nothing, False), f = cursor.NextFeature()
+        While f IsNot Nothing
+            f.Value(cells.FindField("RESIDUAL")) = 9.0 : f.Store() : f = cursor.NextFeature()
+        End While
+        modAlternatives.RestoreAlternativeValues(altB, cells)
+        Assert.All(Rows(folder, "CELLS"), Sub(r) Assert.Equal(0.0, r.Attributes("RESIDUAL")))
+        Assert.Empty(Dialogs.Seen)
+    End Sub
+
+    <Fact>
+    Public Sub RecreateForALayerWithNoAlternativeNameListsTheExistingOnesAndPopulatesTheOneChosen()
+        Dim folder = DataFolder()
+        Dim layer = Budget.Cells(folder, "CELLS", A)
+        Dim id = modAlternatives.GetIDofAlt("ALT")
+        modAlternatives.RecreateAlternative("", layer)
+        Dim form = Dialogs.OpenForm(Of frmAltRecreate)()
+        Assert.Equal({"ALT"}, form.cmbAlts.Items.Cast(Of String)())
+        form.optAltExisting.Checked = True
+        form.cmbAlts.SelectedItem = "ALT"
+        form.cmdRecreate.PerformClick()
+        Assert.Equal(1, Singleton.SBAS.GetNumberAlternatives())
+        Assert.Equal({"ALT"}, Names())
+        Dim row = Rows(folder, "CELLS").Single()
+        Assert.Equal({id, "ALT"}, {row.Attributes("ALT_ID"), row.Attributes("ALT_NAME")})
+        Assert.Equal(CStr(row.Attributes("NAME")).Trim(), Singleton.SBAS.GetAlternative(id).GetCell(CStr(row.Attributes("ID"))).Label)
+        Singleton.RecreateAlt = False
     End Sub
 
     <Fact>
