@@ -268,6 +268,7 @@ ErrHandler:
             pMap = GetpMap
             pFeatLayer = GetLayerbyName(cboText)
             pFeatClass = pFeatLayer.FeatureClass
+            cmbChildLayers.Items.Clear()
 
             ' The checkbox state is passed in, so the macro test depends on whether chRelatedMicro
             ' is checked.
@@ -303,8 +304,8 @@ ErrHandler:
                                     End If
                                 End If
                             Else
-                                ' Any non-cell sublayer disables both controls, even after earlier
-                                ' matches in the same loop.
+                                ' A non-cell sublayer disables both controls; the combo is enabled
+                                ' again after the loop.
                                 chRelatedMicro.Enabled = False
                                 cmbChildLayers.Enabled = False
                             End If
@@ -336,6 +337,7 @@ ErrHandler:
                     End If
 
                 Next m
+                cmbChildLayers.Enabled = True
             Else
                 'The previous selected layer is not a macro layer
 
@@ -344,7 +346,7 @@ ErrHandler:
             End If
         End If
         ' This runs last, so chRelatedMicro is always re-enabled when a budget layer is chosen,
-        ' whatever the loop above set. cmbChildLayers keeps its last state.
+        ' whatever the loop above set. cmbChildLayers keeps the state set above.
         If Not cmbBudget.Text = "" Then
             'for now just enable the ADD GRAPHICS button.... if a micro layer is selected
             btnAdd.Enabled = True

@@ -55,6 +55,7 @@ Friend Class frmNewBudget
                 Exit Sub
             Else
                 CreateMicroLayer(pMap)
+                If singletonSBAS.Status = False Then Exit Sub
             End If
         Else
             ' Set the relation layer...
@@ -96,7 +97,8 @@ Friend Class frmNewBudget
         End If
 
         ' Refreshes the table of contents and the view. This and Me.Close also run when a create
-        ' path exited early with a message.
+        ' path exited early with a message, but not after a failed micro layer, whose form stays
+        ' open for another file name.
         pDoc.UpdateContents()
         pDoc.ActiveView.Refresh()
 
@@ -265,11 +267,11 @@ CreateMacroLayer_Error:
         Exit Sub
 CreateMicroLayer_Error:
         ' Error -2147220653 is treated as a file that already exists. After the prompt, Resume
-        ' Next carries on with the statement after the one that failed.
+        ' runs the failing statement again with the new layer name.
         If Err.Number = "-2147220653" Then 'File Already Exists
             MsgBox("File of same name already exists.  Please use other filename.", MsgBoxStyle.Critical, "Duplicate Filename")
-            theAltName = InputBox("Enter Name for new Layer/Sediment Budget", "New Layer")
-            Resume Next
+            alternateLayerName = InputBox("Enter Name for new Layer/Sediment Budget", "New Layer")
+            Resume
         ElseIf Err.Number = 91 Then ' If none of the Alternative found in List
             MsgBox("Please SELECT an Alternative from the list.", MsgBoxStyle.Information, "Select Alternative")
             Exit Sub
@@ -347,12 +349,12 @@ ErrHandler:
         buf = buf & "|*.shp"
 
         Me.CommonDialog1Save.Filter = buf
-        Me.CommonDialog1Save.ShowDialog()
+        If Me.CommonDialog1Save.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         Me.tbFileName.Text = Me.CommonDialog1Save.FileName
 
         ' Splits the chosen path for CreateBasicSBASLayer. For example, C:\data\beach.shp gives
-        ' name beach.shp and folder C:\data. The dialog result is not checked, so a cancelled
-        ' dialog keeps the previous FileName.
+        ' name beach.shp and folder C:\data. A cancelled dialog leaves the box and the path as
+        ' they were.
         Me.alternateLayerName = System.IO.Path.GetFileName(Me.CommonDialog1Save.FileName)
         Me.alternateFilePath = System.IO.Path.GetDirectoryName(Me.CommonDialog1Save.FileName)
 

@@ -99,7 +99,6 @@ Err:
       Dim gUID As New UID
       Dim lUID As New UID
       Dim pData As IDataset
-      Dim pEditor As IEditor
       gUID.Value = "esriEditor.Editor"
       lUID.Value = "esriEditor.SketchTool"
       pEditor = DirectCast(pApp.FindExtensionByCLSID(gUID), Editor)
@@ -214,6 +213,7 @@ Err:
 
       If pEditor.EditState = esriEditState.esriStateEditing Then
          pEditor.StartOperation()
+         pEditor.StopOperation("Add Graphics")
          pEditor.StopEditing(True)
       Else
          Exit Sub

@@ -55,9 +55,8 @@ Module modCommon
 
     ' This procedure will loop through and set the selectible property for all layers in the map file
     Public Function SetSelectableAllLayers()
-        ' Makes every feature layer selectable, at the top level and one group deep. Each group
-        ' child is cast to IFeatureLayer without a type check, so a child that is not a feature
-        ' layer raises an error and the handler ends the pass.
+        ' Makes every feature layer selectable, at the top level and one group deep. Group
+        ' children that are not feature layers are skipped.
         On Error GoTo ErrHand
         Dim k As Int16, j As Int16, pCompLayer As ESRI.ArcGIS.Carto.ICompositeLayer, pGroupLayer As ESRI.ArcGIS.Carto.IGroupLayer
         Dim pMap = singletonSBAS.Map
@@ -69,8 +68,10 @@ Module modCommon
                 pCompLayer = pGroupLayer
                 For k = 0 To pCompLayer.Count - 1
                     pLayer2 = pCompLayer.Layer(k)
-                    pFeatLayer = pLayer2
-                    pFeatLayer.Selectable = True
+                    If TypeOf pLayer2 Is ESRI.ArcGIS.Carto.IFeatureLayer Then
+                        pFeatLayer = pLayer2
+                        pFeatLayer.Selectable = True
+                    End If
                 Next
             ElseIf TypeOf pLayer Is ESRI.ArcGIS.Carto.IFeatureLayer Then
                 If TypeOf pLayer Is ESRI.ArcGIS.Carto.IFeatureLayer Then
@@ -351,8 +352,8 @@ ErrHand:
         pDoc = singletonSBAS.Doc
         pMap = pDoc.FocusMap
         ' Moves pLayer out of the top level and into the group named strAltName, creating that
-        ' group when none exists. The layer goes into every top-level group with this exact name.
-        ' This match is not trimmed, unlike the check in GroupNameExists.
+        ' group when none exists. The layer goes into the first top-level group with this exact
+        ' name. This match is not trimmed, unlike the check in GroupNameExists.
         If GroupNameExists(strAltName) = True Then
             For i = 0 To pMap.LayerCount - 1
                 If TypeOf pMap.Layer(i) Is ESRI.ArcGIS.Carto.IGroupLayer Then
@@ -360,6 +361,7 @@ ErrHand:
                     If pNewGroupLayer.Name = strAltName Then
                         pNewGroupLayer.Add(pLayer)
                         pMap.DeleteLayer(pLayer)
+                        Exit For
                     End If
                 End If
             Next i
@@ -896,7 +898,7 @@ ErrHand:
 
         Dim pEditor As ESRI.ArcGIS.Editor.IEditor
         Dim pUID As ESRI.ArcGIS.esriSystem.UID = New UID
-        pUID.Value = "esriCore.Editor"
+        pUID.Value = "esriEditor.Editor"
 
         pEditor = singletonSBAS.App.FindExtensionByCLSID(pUID)
         ' True saves pending edits before the session ends.
@@ -1305,7 +1307,7 @@ ErrHand:
         pWsName.PathName = strPath
         ' Opens through a shapefile workspace, so strFC is the file name without the .shp
         ' extension.
-        pWsName.WorkspaceFactoryProgID = "esriCore.ShapefileWorkspaceFactory.1"
+        pWsName.WorkspaceFactoryProgID = "esriDataSourcesFile.ShapefileWorkspaceFactory"
 
         'create dataset object
         pDsName = New ESRI.ArcGIS.Geodatabase.FeatureClassName
@@ -1315,8 +1317,8 @@ ErrHand:
         'open file layer
         pName = pDsName
         pFeatClass = pName.Open
-        'verify that we have a point feature class
-        If pFeatClass.Fields.Field(1).GeometryDef.GeometryType = esriGeometryType.esriGeometryPoint = False Then
+        'verify that we have a feature class with shapes
+        If pFeatClass.ShapeType = esriGeometryType.esriGeometryNull Then
             Exit Function
         End If
 
@@ -1337,7 +1339,7 @@ err_:
     End Function
 
     Public Sub DeleteExistingShapefile(ByVal sShapePath As String, ByVal sShapeName As String)
-        ' Deletes the named point shapefile if it exists. A trailing backslash and the .shp
+        ' Deletes the named shapefile if it exists. A trailing backslash and the .shp
         ' extension are stripped first; for example, "data\" with "roads.shp" becomes folder
         ' "data" and name "roads". Opening the workspace first sends a folder that cannot be
         ' opened to the message-box handler.
@@ -1363,8 +1365,8 @@ err_:
 
         'verify file doesn't already exist
         pNewFClass = OpenFeatureClass(sShapePath, sShapeName)
-        ' OpenFeatureClass returns Nothing for a missing or non-point shapefile, so such files are
-        ' left in place. A missing file is also logged through WriteErrorMsg in that call.
+        ' OpenFeatureClass returns Nothing for a missing shapefile, so nothing is deleted. A missing
+        ' file is also logged through WriteErrorMsg in that call.
         pDataset = pNewFClass
         If Not pDataset Is Nothing Then
             If pDataset.CanDelete Then

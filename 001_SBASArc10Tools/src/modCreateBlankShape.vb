@@ -138,9 +138,9 @@ L1:
 
         pFeatureClass = Nothing
         strFileName = strFileName
-        ' CreateTempShapefile returns True only once the class is created; on any exception it
-        ' shows the message and returns False, leaving pFeatureClass Nothing, so no graphics are
-        ' copied and no layer is added.
+        ' CreateTempShapefile returns True only once the class is created; any exception it meets
+        ' comes to the handler below, leaving pFeatureClass Nothing, so no graphics are copied and
+        ' no layer is added.
         If (CreateTempShapefile(strFileName, False, geomType, pMap.SpatialReference, pFeatureClass, strFolder)) Then
             Dim PGraphicsContainer As ESRI.ArcGIS.Carto.IGraphicsContainer
             Dim pGCS3 As ESRI.ArcGIS.Carto.IGraphicsContainerSelect
@@ -251,18 +251,17 @@ L0:
         If Not pFeatureClass Is Nothing Then
             theLayer = GetLayerbyName(strLayerName)
             pMap = singletonSBAS.Map
-            ' The new layer is taken from index 0, so this relies on the layer just added by
-            ' AddShapefile2Map being the map's first layer; any layer inserted in between would be
-            ' tagged instead.
-            theLayer = pMap.Layer(0)
+            ' The new layer is found by its name; when AddShapefile2Map could not add it, nothing
+            ' is tagged and the function returns False.
+            If theLayer Is Nothing Then GoTo L2
 
             EditAltAttribute(strAltID, strAltLabel, theLayer)
 
             CreateBasicSBASLayer = True
             Exit Function
         End If
-' Reached both on error and when no feature class was built; in the second case Err.Number is 0,
-' so nothing is logged and the function just returns False.
+' Reached both on error and when no feature class was built or its layer was not added; in the
+' second case Err.Number is 0, so nothing is logged and the function just returns False.
 L2:
         If Err.Number Then
             ErrorHandling.WriteErrorMsg(CStr(Err.Number), Err.Description, "CreateBasicSBASLayer")
@@ -475,7 +474,7 @@ L2:
             ' The references are dropped first so the collection can reclaim their COM wrappers.
             GC.Collect()
         Catch ex As Exception
-            MsgBox(ex.Message)
+            Throw
         End Try
     End Function
 

@@ -140,4 +140,81 @@ Public Class BudgetTests
         Assert.Equal(0, Host.Map.LayerCount)
         Assert.Empty(IO.Directory.GetFiles(folder))
     End Sub
+
+    <Fact>
+    Public Sub BrowseCancelledKeepsThePathShown()
+        Dim shown As String = Nothing, afterCancel As String = Nothing, failure As Exception = Nothing
+        Host.AddGraphic(A)
+        Click(Of ConvertGraphicsToLayer)(Dialogs.Type("ALT"),
+                                         Sub(f) f.BeginInvoke(Sub()
+                                                                  shown = DirectCast(f, frmNewBudget).tbFileName.Text
+                                                                  Dialogs.Answer(Dialogs.Press("Cancel"))
+                                                                  Try : Dialogs.Click(f, "Browse ...") : Catch ex As Exception : failure = ex : End Try
+                                                                  afterCancel = DirectCast(f, frmNewBudget).tbFileName.Text
+                                                                  Dialogs.Click(f, "Cancel")
+                                                                  f.Dispose()
+                                                              End Sub))
+
+        Assert.Null(failure)
+        Assert.NotEmpty(shown)
+        Assert.Equal(shown, afterCancel)
+    End Sub
+
+    <Fact>
+    Public Sub AddGraphicsToAMacroLayerOffersTheMicroCellLayersWhateverOtherLayersTheMapHas()
+        Dim folder = DataFolder()
+        Budget.Fluxes(folder, "FLUXES", "LINESTRING(5 5,15 5)")
+        Dim micro = Budget.Cells(folder, "CELLS", A, B)
+        Host.AddGraphic("POLYGON((-1 -1,21 -1,21 11,-1 11,-1 -1))")
+        Click(Of ConvertGraphicsToLayer)(Budget.NewBudget(IO.Path.Combine(folder, "MACRO.shp"), micro.Name))
+        Dim macro = Host.Map.Layer(0)
+        Host.AddGraphic("POLYGON((20 0,30 0,30 10,20 10,20 0))")
+        Host.SelectLayer(macro)
+        Click(Of AddGraphics)()
+        Dim f = Dialogs.OpenForm(Of frmAddCells)()
+        f.cmbBudget.Text = macro.Name
+
+        Assert.Equal({micro.Name}, f.cmbChildLayers.Items.Cast(Of String)())
+        Assert.True(f.cmbChildLayers.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AGraphicThatFailsToConvertIsPassedOverAndTheEditSessionCanBeStopped()
+        Dim folder = DataFolder()
+        Dim cells = Budget.Cells(folder, "CELLS", A)
+        Host.Map.AddLayer(New GroupLayer With {.Name = "GROUP"})
+        Host.AddGraphic(B)
+        ' as frmAddCells does, but with no layer given: map layer 0, a group, is no feature layer
+        modAddGraphic2Shape.StartEditing(cells)
+        Assert.Null(Record.Exception(Sub() modAddGraphic2Shape.AddGraphic2CurrentLayer(False)))
+        modAddGraphic2Shape.StopEditing()
+
+        Assert.NotEqual(ESRI.ArcGIS.Editor.esriEditState.esriStateEditing, Host.Application.Editor.EditState)
+    End Sub
+
+    <Fact>
+    Public Sub EditValuesMakesEveryFeatureLayerSelectableAgainPastAGroupedNonFeatureLayer()
+        Dim folder = DataFolder()
+        Dim cells = Budget.Cells(folder, "CELLS", A)
+        Dim other As New FeatureLayer With {.Name = "BASE MAP"}
+        Dim group As New GroupLayer With {.Name = "BASE"}
+        group.Add(New GroupLayer With {.Name = "IMAGERY"})
+        group.Add(other)
+        Host.Map.AddLayer(group)
+        Host.SelectLayer(cells)
+        Host.SelectFeatures("")
+        Click(Of EdiValues)(Dialogs.Press("OK"))
+
+        Assert.True(other.Selectable)
+        Assert.DoesNotContain(Dialogs.Seen, Function(m) m.EndsWith("SetSelectableAllLayers"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteExistingShapefileDeletesACellShapefile()
+        Dim folder = DataFolder()
+        Budget.Cells(folder, "CELLS", A)
+        modCommon.DeleteExistingShapefile(folder, "CELLS.shp")
+
+        Assert.False(IO.File.Exists(IO.Path.Combine(folder, "CELLS.shp")))
+    End Sub
 End Class
