@@ -158,14 +158,15 @@ L1:
 
         Exit Function
 
-' Every branch below leaves the return value as Nothing, because the assignment at the end of the
-' body is skipped; CreateBasicSBASLayer treats Nothing as failure.
+' Every branch below but the first leaves the return value as Nothing, because the assignment at
+' the end of the body is skipped; CreateBasicSBASLayer treats Nothing as failure.
 L0:
         If Err.Number = CDbl("-2147220653") Then
             MsgBox("File of same name already exists in working directory.  Please use other filename.", MsgBoxStyle.Critical, "Duplicate Filename")
-            ' The new name goes back only through ByRef strFileName; no second attempt is made
-            ' from here.
+            ' The new name also goes back through ByRef strFileName; Resume tries the creation
+            ' again with it.
             strFileName = InputBox("Enter Name for new Layer.", "New Layer")
+            Resume
         ElseIf Err.Number = CDbl("-2147220655") Then
             strFileName = InputBox("Invalid File Name.  Please enter new name.", "Invalid Filename - Re-enter.")
             ' CreateNewShape reads the selected graphic type again and starts over with the new
