@@ -104,9 +104,9 @@ Module modAttTable
         ' Scans top-level layers in TOC order. For group layers it also scans each child.
         For lngFeatCnt = g To pMap.LayerCount - 1
 
-            ' Only the first layer that leaves pLayer set is processed. Later flux layers are
-            ' never visited.
+            ' The scan ends after the first flux layer whose first feature carries strAltID.
             If bolFlxLayerFound = True Then Exit For
+            pLayer = Nothing
 
             If TypeOf pMap.Layer(lngFeatCnt) Is IGroupLayer Then
                 pGroupLayer = CType(pMap.Layer(lngFeatCnt), IGroupLayer)
@@ -128,8 +128,6 @@ Module modAttTable
 
             End If
 
-            ' pLayer is not cleared per iteration, so a layer found by an earlier call also passes
-            ' this test.
             If Not pLayer Is Nothing Then
 
                 pFeatLayer = pLayer
@@ -175,11 +173,9 @@ Module modAttTable
 
                     End While
 
+                    bolFlxLayerFound = True
                 End If
 
-                ' Set whether or not the alternative ID matched, so a non-matching first layer
-                ' still ends the scan.
-                bolFlxLayerFound = True
                 lngFlxCnt += 1
 
             End If
@@ -525,6 +521,7 @@ LocalError:
         For lngFeatCnt = 0 To pMap.LayerCount - 1
 
             pLayer = pMap.Layer(lngFeatCnt)
+            pFeatLayer = Nothing
 
             If TypeOf pLayer Is IGroupLayer And bolSBASLayer Then
 

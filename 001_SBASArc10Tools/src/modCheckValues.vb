@@ -123,8 +123,8 @@ Module modCheckValues
                             Dim pSBASAlt As SBAS2001.Alternative
                             pSBASAlt = singletonSBAS.SBAS.GetAlternative(strSBASAltID)
 
-                            iSBASCell = pSBASAlt.GetCell(strLayerName)
-                            If iSBASCell.IsParentCell Then
+                            iSBASCell = If(pSBASAlt Is Nothing, Nothing, pSBASAlt.GetCell(strLayerName))
+                            If Not iSBASCell Is Nothing AndAlso iSBASCell.IsParentCell Then
 
                                 ' A parent cell is returned only if the flux line starts or ends
                                 ' inside it; a line that merely crosses the cell is skipped even
@@ -162,8 +162,8 @@ Module modCheckValues
                         Dim pSBASAlt As SBAS2001.Alternative
                         pSBASAlt = singletonSBAS.SBAS.GetAlternative(strSBASAltID)
 
-                        iSBASCell = pSBASAlt.GetCell(strLayerName)
-                        If iSBASCell.IsParentCell Then
+                        iSBASCell = If(pSBASAlt Is Nothing, Nothing, pSBASAlt.GetCell(strLayerName))
+                        If Not iSBASCell Is Nothing AndAlso iSBASCell.IsParentCell Then
                             If (pFromPtRO.Within(pInsideRO) Or pToPtRO.Within(pInsideRO)) Then
                                 Return pMacroFeature
                             End If
@@ -179,8 +179,7 @@ Module modCheckValues
         Return pMacroFeature
 
 ErrorHandler:
-        ' Error 91 ends the whole search with Nothing and no message, even if a later layer or
-        ' cell would have matched.
+        ' Error 91 ends the whole search with Nothing and no message.
         If Err.Number = 91 Then
             Exit Function
         Else
@@ -255,7 +254,7 @@ ErrorHandler:
         pFeature = pFeatureCur.NextFeature
 
         'check to see if the shape is null
-        If pFeature.Shape Is Nothing Then
+        If Not pFeature Is Nothing AndAlso pFeature.Shape Is Nothing Then
             MsgBox(pFeatClass.AliasName & " seems to be corrupted.  Please repair using the ArcToolbox and try again.", MsgBoxStyle.Critical, "Corrupt SBAS Shape")
             Return False
         End If
@@ -265,7 +264,7 @@ ErrorHandler:
         While Not pFeature Is Nothing
             ' The alternative is looked up for every feature, before the polygon and ID tests.
             pSBASAlt = singletonSBAS.SBAS.GetAlternative(CStr(pFeature.Value(pFeatureCur.FindField(singletonSBAS.AltIDFld))))
-            If pFeature.Shape.GeometryType = ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon Then
+            If Not pFeature.Shape Is Nothing AndAlso pFeature.Shape.GeometryType = ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon Then
                 If Not String.IsNullOrEmpty(CStr(pFeature.Value(pFeatureCur.FindField(singletonSBAS.IDFld)))) Then
                     pCell = pSBASAlt.GetCell(CStr(pFeature.Value(pFeatureCur.FindField(singletonSBAS.IDFld))))
                     ' A cell ID with no matching model cell is skipped instead of failing.

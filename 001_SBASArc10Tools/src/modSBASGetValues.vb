@@ -110,6 +110,7 @@ L0:
         Dim sAltID As String
         For j As Short = 0 To pMap.LayerCount - 1
             pLayer = pMap.Layer(j)
+            pFeatLayer = Nothing
             ' The scan stops at the first raster layer; layers after it are not examined.
             If TypeOf pLayer Is IRasterLayer Then Exit For
             If TypeOf pLayer Is IGroupLayer Then
@@ -230,14 +231,11 @@ L0:
         Else
             pLayer = GetLayerbySBASID(strCellID)
         End If
-        ' When pLayer is Nothing this read raises error 91, which the handler resumes past, so
-        ' control still reaches the Nothing check below and shows the message.
-        Dim strLayerName As String = pLayer.Name
-
         If pLayer Is Nothing Then
             MsgBox("Please select a Sediment Budget Layer", MsgBoxStyle.Information)
             Exit Sub
         End If
+        Dim strLayerName As String = pLayer.Name
         Dim i As Short
         Dim strAltID As String
         Dim iLayerID As Short
@@ -268,6 +266,7 @@ L0:
             Dim pLineFeature As IFeature = pCellFeature
             For l As Short = 0 To pMap.LayerCount - 1
                 pLayer = pMap.Layer(l)
+                pFeatLayer = Nothing
                 If TypeOf pLayer Is IGroupLayer Then
 
                     Dim iCompositeLayer As IGroupLayer = CType(pLayer, IGroupLayer)
@@ -335,6 +334,7 @@ L0:
                 End If
             Next
         Else
+            If String.IsNullOrEmpty(strCellID) Then strCellID = pRow.Value(pCursor.FindField(singletonSBAS.IDFld))
             eCellids = theAlternative.GetCell(strCellID).Residual
             Dim iResField As Integer
             iResField = pCursor.FindField(singletonSBAS.ResidualFld)
@@ -348,17 +348,17 @@ L0:
 
         End If
         pCursor.Flush()
-        pFCurCells.Flush()
+        If Not pFCurCells Is Nothing Then pFCurCells.Flush()
         pCursor = Nothing
         pFCurCells = Nothing
 
 
         Exit Sub
 L0:
-        ' Errors 91 and 13 resume at the next statement, so a missing object or an unconvertible
-        ' value skips only the failing step. Code -2147217327 ends the routine without logging,
-        ' and any other error is logged.
-        If Err.Number = 91 Or Err.Number = 13 Then
+        ' Error 13 resumes at the next statement, so an unconvertible value skips only the
+        ' failing step. Code -2147217327 ends the routine without logging, and any other error,
+        ' such as no selected feature or a cell missing from the alternative, is logged.
+        If Err.Number = 13 Then
 
             Resume Next
 
@@ -500,7 +500,7 @@ L0:
             glayer = pDoc.FocusMap(LayerLoc)
             compositelayer = glayer
             For i = 0 To compositelayer.Count - 1
-                pLayer = compositelayer(p)
+                pLayer = compositelayer(i)
             Next
 
         End If
@@ -586,7 +586,7 @@ L0:
                         pSFilt = New SpatialFilter
                         pSFilt.WhereClause = singletonSBAS.IDFld & "='" & Replace(strID, "'", "''") & "'"
                         pCursor = pTable.Search(pSFilt, False)
-                        If Not pCursor Is Nothing Then
+                        If Not pCursor.NextRow Is Nothing Then
                             tempLayer = pLayer
                             ' This Exit For leaves only the loop over group members. The scan of
                             ' top-level layers goes on, so a later qualifying layer replaces
@@ -603,7 +603,7 @@ L0:
                     pSFilt = New SpatialFilter
                     pSFilt.WhereClause = singletonSBAS.IDFld & "='" & Replace(strID, "'", "''") & "'"
                     pCursor = pTable.Search(pSFilt, False)
-                    If Not pCursor Is Nothing Then
+                    If Not pCursor.NextRow Is Nothing Then
                         tempLayer = pLayer
                         ' Leaves the top-level scan, so the first qualifying ungrouped layer is
                         ' returned.
@@ -725,7 +725,6 @@ L0:
         For j As Short = 0 To pMap.LayerCount - 1
             pLayer = pMap.Layer(j)
             If TypeOf pLayer Is IGroupLayer Then
-                j = 0
 
                 Dim iCompositeLayer As IGroupLayer = CType(pLayer, IGroupLayer)
                 Dim iSecCompositeLayer As ICompositeLayer = CType(iCompositeLayer, ICompositeLayer)
