@@ -142,7 +142,9 @@ Public Class RemoveCells
             iAlt = pCursor.FindField(singletonSBAS.AltIDFld)
             AltPart = pRow.Value(iAlt).ToString()
             ' The alternative named in the row's alternative-ID field is made current. Nothing
-            ' ends the run; rows handled earlier stay removed.
+            ' ends the run; rows handled earlier stay removed. The previous row's alternative is
+            ' saved when the row's alternative differs from it.
+            If Not pAlt Is Nothing AndAlso pAlt.Id <> AltPart Then Call SBAS_Arc10_Tools.AutoSaveAlternative(pAlt.Id)
             pAlt = singletonSBAS.SBAS.GetAlternative(AltPart)
             pAlt = singletonSBAS.SBAS.SetCurrentAlternative(AltPart)
             If pAlt Is Nothing Then
@@ -183,6 +185,9 @@ Public Class RemoveCells
                     MsgBox("Selected layer is not a flux or cell.  Cannot Delete.")
                     Return
                 End If
+            Else
+                ' A declined row leaves the selection, so the delete after the loop keeps its feature.
+                pFeatSelection.SelectFeatures(New QueryFilter With {.WhereClause = "FID = " & pRow.OID}, esriSelectionResultEnum.esriSelectionResultSubtract, False)
             End If
             pRow = pCursor.NextRow
         Loop
@@ -192,8 +197,8 @@ Public Class RemoveCells
         pfeatCursor.Flush()
         pfeatCursor = Nothing
         Try
-            ' Saving happens once, after the loop, and covers only the alternative of the last row
-            ' processed.
+            ' The alternative of the last row processed is saved here; earlier ones were saved in
+            ' the loop.
             Call SBAS_Arc10_Tools.AutoSaveAlternative(pAlt.Id)
         Catch ex As Exception
             MsgBox(Err.Number & "  " & Err.Description & ", unable to save Alternative")

@@ -20,7 +20,7 @@ Friend Class frmRemoveMacro
 	Dim pDoc As IMxDocument
 	Dim pMap As IMap
 	''' <summary>
-	''' This is a form field, so Click starts with whatever layer Load last left here.
+	''' This is a form field, shared by Load and Click; Click clears it before its search.
 	''' </summary>
 	Dim pLayer As ILayer
 	Dim strLayer As String
@@ -96,14 +96,15 @@ Friend Class frmRemoveMacro
 
         pDoc = pApp.Document
         pMap = pDoc.FocusMap
+        pLayer = Nothing
 
         For intCount = 0 To pMap.LayerCount - 1
-            If TypeOf pLayer Is IGroupLayer Then
-                pGroupLayer = pLayer
+            If TypeOf pMap.Layer(intCount) Is IGroupLayer Then
+                pGroupLayer = pMap.Layer(intCount)
                 pLayer1 = pGroupLayer
                 For intLayer = 0 To pLayer1.Count - 1
                     pLayer2 = pLayer1.Layer(intLayer)
-                    If pMap.Layer(intCount).Name = strLayer1 Then
+                    If pLayer2.Name = strLayer1 Then
                         pLayer = pLayer2
                     End If 'pmap.Layer(intCount .. 
                 Next intLayer
@@ -139,6 +140,7 @@ Friend Class frmRemoveMacro
 
                 End While 'End While Not pRow Is Nothing
 
+                Exit For
             End If 'End If Not pLayer Is Nothing 
 
         Next 'next intCount
@@ -196,7 +198,7 @@ Friend Class frmRemoveMacro
 
                 ' Only the first feature's shape is checked, and only polygon layers are tested
                 ' for parent cells.
-                If pFeature.Shape.GeometryType = esriGeometryType.esriGeometryPolygon Then
+                If Not pFeature Is Nothing AndAlso pFeature.Shape.GeometryType = esriGeometryType.esriGeometryPolygon Then
                     strAltID = modSBASGetValues.GetLayerID(pLayer, singletonSBAS.AltIDFld)
                     pFeatLayer = pLayer
                     pFeatClass = pFeatLayer.FeatureClass
@@ -208,15 +210,13 @@ Friend Class frmRemoveMacro
                     theAlternative = singletonSBAS.SBAS.SetCurrentAlternative(strAltID)
 
                     While Not pRow Is Nothing
-                        strCellID = modSBASGetValues.GetLayerID(pLayer, singletonSBAS.IDFld)
+                        strCellID = pRow.Value(pCursor.FindField(singletonSBAS.IDFld))
                         'SBAS2001
                         theCell = theAlternative.GetCell(strCellID)
                         ' A layer is listed if any one of its cells is a parent cell.
                         If theCell.IsParentCell Then
                             cmbMacroCell.Items.Add(strList)
-                            ' This exits the whole Load handler, so the list holds at most one
-                            ' layer.
-                            Exit Sub
+                            Exit While
                         End If
                         pRow = pCursor.NextRow
                     End While 'end while not prow is nothing

@@ -92,6 +92,8 @@ Module modSBASEdit
 
         pExtensionUID = New ESRI.ArcGIS.esriSystem.UID
         pFeatCur = Nothing
+        pFeatLayer = Nothing
+        theCell = Nothing
 
         pApp = singletonSBAS.App
         pExtensionUID.Value = "esriEditor.Editor"
@@ -182,7 +184,7 @@ Module modSBASEdit
                         Exit Sub
                     End If
                     theCell = theAlternative.GetCell(strCellID)
-                    If Check_StandAloneShape(pFeatClass) Then
+                    If Not theCell Is Nothing AndAlso Check_StandAloneShape(pFeatClass) Then
                         theAlternative.GetCell(theCell.Id).AddPlacement()
                         theAlternative.GetCell(theCell.Id).AddRemoval()
                     End If
@@ -325,7 +327,7 @@ ErrHandler:
         Dim pNewFeature As ESRI.ArcGIS.Geodatabase.IFeature
         Dim fltClass As Object
         Dim pLayer As Object
-        Dim strAltID As Object = Nothing
+        Dim strAltID As Object = theAlternative.Id
 
         For i = 0 To pMap.LayerCount - 1
             If TypeOf pMap.Layer(i) Is ESRI.ArcGIS.Carto.IGroupLayer Then
@@ -481,9 +483,9 @@ ErrHandler:
 
         On Error GoTo ErrHandler
 
-        ' Parent macro cells keep their links; flux arrows are linked here only to non-parent
-        ' cells.
-        If theCell.IsParentCell Then Exit Sub
+        ' A cell collapsed into a macro gets no link here; a parent macro cell does, as EditFlux
+        ' links an arrow to the macro cell the user chose.
+        If theCell.IsCollapsedCell Then Exit Sub
         Dim flxcol, flxname As Int16
         Dim strFluxid As String
         Dim theFlux As SBAS2001.Flux

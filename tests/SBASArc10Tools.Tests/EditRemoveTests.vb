@@ -43,6 +43,22 @@ Public Class EditRemoveTests
         Host.SelectFeatures(where)
     End Sub
 
+    ''' <summary>The user's own polygon shapefile &lt;folder&gt;/&lt;name&gt;.shp (made elsewhere) with the given fields, added to the map.</summary>
+    Private Function OwnLayer(name As String, wkt As String, attrs As NetTopologySuite.Features.AttributesTable) As IFeatureLayer
+        Dim path = IO.Path.Combine(folder, name & ".shp")
+        Shapefile.WriteAllFeatures({New NetTopologySuite.Features.Feature(New NetTopologySuite.IO.WKTReader().Read(wkt), attrs)}, path)
+        Host.AddData({path})
+        Return DirectCast(Host.Map.Layer(0), IFeatureLayer)
+    End Function
+
+    ''' <summary>The macro layer &lt;folder&gt;/&lt;name&gt;.shp over the given cell layer, made through the add-in's job.</summary>
+    Private Function Macro(name As String, cells As ILayer, ParamArray wkts() As String) As ILayer
+        For Each w In wkts : Host.AddGraphic(w) : Next
+        Host.SelectAllGraphics()
+        Click(Of ConvertGraphicsToLayer)(Budget.NewBudget(IO.Path.Combine(folder, name & ".shp"), cells.Name))
+        Return Host.Map.Layer(0)
+    End Function
+
     <Fact>
     Public Sub EditValuesOnACellWritesTheEngineValuesAndLinksTheFluxToBothCells()
         Dim cells = Budget.Cells(folder, "CELLS", A, B)
@@ -120,6 +136,45 @@ Public Class EditRemoveTests
     End Sub
 
     <Fact>
+    Public Sub EditValuesOnAStandAloneShapeCreatesItsCellAndALaterNonBudgetLayerEditsNothing()
+        Dim ok As Boolean
+        Dim altId = Singleton.SBAS.CreateAlternative("OWN", ok)
+        Dim own = OwnLayer("OWN", A, New NetTopologySuite.Features.AttributesTable From {{"ALT_ID", altId}, {"ID", "NONE"}, {"NAME", "OWNCELL"}, {"RESIDUAL", 0.0}})
+        Pick(own, "")
+        Click(Of EdiValues)(CellValues("10", "50", "5"))
+
+        Dim id = CStr(Rows("OWN").Single().Attributes("ID"))
+        Dim cell = Singleton.SBAS.GetAlternative(altId).GetCell(id)
+        Assert.Equal("OWNCELL", cell.Label)
+        Assert.Equal(35.0, CDbl(Rows("OWN").Single().Attributes("RESIDUAL")))
+
+        ' a layer that is no budget layer, picked after that edit, edits no cell
+        Pick(OwnLayer("PLAIN", B, New NetTopologySuite.Features.AttributesTable From {{"NAME", "PLAIN"}}), "")
+        Dim shown = Dialogs.Seen.Count
+        Click(Of EdiValues)(CellValues("99", "0", "0"))
+        Assert.Equal(10.0, cell.dv)
+        Assert.Equal(shown, Dialogs.Seen.Count)
+    End Sub
+
+    <Fact>
+    Public Sub EditValuesOnAFluxLinksItToTheMacroCellWhenTheUserSaysYes()
+        Dim cells = Budget.Cells(folder, "CELLS", A, B, C)
+        Macro("MACRO", cells, "POLYGON((1 1,19 1,19 9,1 9,1 1))")
+        Dim macroId = CStr(Rows("MACRO").Single().Attributes("ID"))
+        Dim fluxes = Budget.Fluxes(folder, "FLUXES", "LINESTRING(15 5,25 5)")
+        Dim fluxId = CStr(Rows("FLUXES").Single().Attributes("ID"))
+        Pick(fluxes, "")
+        Click(Of EdiValues)(Dialogs.Press("Yes"), Dialogs.Press("Cancel"))
+
+        Assert.Contains(Dialogs.Seen, Function(m) m.StartsWith("An endpoint of the selected Flux interects a Macro Budget Cell."))
+        Dim sbd = IO.Path.Combine(folder, "LINKS.SBD")
+        Singleton.SBAS.SetCurrentAlternative(Alt.Id)
+        Singleton.SBAS.SaveData(sbd)
+        Dim macroLine = IO.File.ReadAllLines(sbd).Select(Function(l) l.Split(ControlChars.Tab)).Single(Function(r) r(0) = "C" AndAlso r(1) = macroId)
+        Assert.Equal(fluxId, macroLine(6))
+    End Sub
+
+    <Fact>
     Public Sub RemoveCellsWithoutAnEditSessionIsToldAndKeepsTheCell()
         Dim cells = Budget.Cells(folder, "CELLS", A, B)
         Pick(cells, "FID = 0")
@@ -128,6 +183,18 @@ Public Class EditRemoveTests
         Assert.Contains("An Edit session must be started, before a cell can be removed.", Dialogs.Seen)
         Assert.Equal(2, Rows("CELLS").Length)
         Assert.All(Rows("CELLS"), Sub(r) Assert.NotNull(Alt.GetCell(CStr(r.Attributes("ID")))))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveCellsKeepsTheRowTheUserDeclinesAndItsCell()
+        Dim cells = Budget.Cells(folder, "CELLS", A, B, C)
+        Dim ids = Rows("CELLS").Select(Function(r) CStr(r.Attributes("ID"))).ToArray()
+        Pick(cells, "")
+        Host.StartEditing()
+        Click(Of RemoveCells)(Dialogs.Press("Yes"), Dialogs.Press("No"), Dialogs.Press("Yes"))
+
+        Assert.Equal({ids(1)}, Rows("CELLS").Select(Function(r) CStr(r.Attributes("ID"))))
+        Assert.Equal({False, True, False}, ids.Select(Function(id) Alt.GetCell(id) IsNot Nothing))
     End Sub
 
     <Fact>
@@ -149,6 +216,38 @@ Public Class EditRemoveTests
 
         Assert.Equal(1, Host.Map.LayerCount)
         Assert.Same(cells, Host.Map.Layer(0))
+        Assert.All(parents, Sub(id) Assert.Null(Alt.GetCell(id)))
+        Assert.All(Rows("CELLS"), Sub(r) Assert.False(Alt.GetCell(CStr(r.Attributes("ID"))).IsCollapsedCell))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveMacroBudgetListsEveryMacroLayerAndRemovesEachOneTopLevelOrInAGroup()
+        Dim cells = Budget.Cells(folder, "CELLS", A, B, C, "POLYGON((30 0,40 0,40 10,30 10,30 0))")
+        Dim grouped = Macro("MACROA", cells, "POLYGON((1 1,19 1,19 9,1 9,1 1))")
+        ' its first row covers no cell, so only its second is a parent cell
+        Dim top = Macro("MACROB", cells, "POLYGON((50 0,60 0,60 10,50 10,50 0))", "POLYGON((21 1,39 1,39 9,21 9,21 1))")
+        Dim parents = Rows("MACROA").Concat(Rows("MACROB")).Select(Function(r) CStr(r.Attributes("ID"))).ToArray()
+        Assert.False(Alt.GetCell(CStr(Rows("MACROB")(0).Attributes("ID"))).IsParentCell)
+        Dim group As New GroupLayer With {.Name = "GROUP"}
+        Host.Map.DeleteLayer(grouped)
+        group.Add(grouped)
+        Host.Map.AddLayer(group)
+        ' a layer with no features, on top
+        Using w = Shapefile.OpenWrite(IO.Path.Combine(folder, "EMPTY.shp"), New NetTopologySuite.IO.Esri.Shapefiles.Writers.ShapefileWriterOptions(ShapeType.Polygon, New NetTopologySuite.IO.Esri.Dbf.Fields.DbfCharacterField("NAME")))
+        End Using
+        Host.AddData({IO.Path.Combine(folder, "EMPTY.shp")})
+
+        Click(Of RemoveMacroBudget)()
+        Dim f = Dialogs.OpenForm(Of frmRemoveMacro)()
+        Assert.Equal({grouped.Name, top.Name}, f.cmbMacroCell.Items.Cast(Of String)())
+        For Each i In {1, 0}
+            f.cmbMacroCell.SelectedIndex = i
+            Dialogs.Answer(Dialogs.Press("Yes"))
+            Dialogs.Click(f, "btnRemove")
+        Next
+
+        Assert.Equal({"EMPTY", "GROUP", cells.Name}, Enumerable.Range(0, Host.Map.LayerCount).Select(Function(i) Host.Map.Layer(i).Name))
+        Assert.Equal(0, group.Count)
         Assert.All(parents, Sub(id) Assert.Null(Alt.GetCell(id)))
         Assert.All(Rows("CELLS"), Sub(r) Assert.False(Alt.GetCell(CStr(r.Attributes("ID"))).IsCollapsedCell))
     End Sub
