@@ -209,12 +209,12 @@ Friend Class frmRemoveMacro
                     'SBAS2001
                     theAlternative = singletonSBAS.SBAS.SetCurrentAlternative(strAltID)
 
-                    While Not pRow Is Nothing
+                    While Not pRow Is Nothing And Not theAlternative Is Nothing
                         strCellID = pRow.Value(pCursor.FindField(singletonSBAS.IDFld))
                         'SBAS2001
                         theCell = theAlternative.GetCell(strCellID)
                         ' A layer is listed if any one of its cells is a parent cell.
-                        If theCell.IsParentCell Then
+                        If Not theCell Is Nothing AndAlso theCell.IsParentCell Then
                             cmbMacroCell.Items.Add(strList)
                             Exit While
                         End If

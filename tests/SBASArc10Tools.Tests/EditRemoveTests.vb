@@ -236,6 +236,9 @@ Public Class EditRemoveTests
         Using w = Shapefile.OpenWrite(IO.Path.Combine(folder, "EMPTY.shp"), New NetTopologySuite.IO.Esri.Shapefiles.Writers.ShapefileWriterOptions(ShapeType.Polygon, New NetTopologySuite.IO.Esri.Dbf.Fields.DbfCharacterField("NAME")))
         End Using
         Host.AddData({IO.Path.Combine(folder, "EMPTY.shp")})
+        ' a user's own polygons, and a shape with the alternative's id whose cell the alternative lacks
+        OwnLayer("PLAIN", A, New NetTopologySuite.Features.AttributesTable From {{"NAME", "PLAIN"}})
+        OwnLayer("OWN", B, New NetTopologySuite.Features.AttributesTable From {{"ALT_ID", Alt.Id}, {"ID", "NONE"}, {"NAME", "OWNCELL"}})
 
         Click(Of RemoveMacroBudget)()
         Dim f = Dialogs.OpenForm(Of frmRemoveMacro)()
@@ -246,7 +249,7 @@ Public Class EditRemoveTests
             Dialogs.Click(f, "btnRemove")
         Next
 
-        Assert.Equal({"EMPTY", "GROUP", cells.Name}, Enumerable.Range(0, Host.Map.LayerCount).Select(Function(i) Host.Map.Layer(i).Name))
+        Assert.Equal({"OWN", "PLAIN", "EMPTY", "GROUP", cells.Name}, Enumerable.Range(0, Host.Map.LayerCount).Select(Function(i) Host.Map.Layer(i).Name))
         Assert.Equal(0, group.Count)
         Assert.All(parents, Sub(id) Assert.Null(Alt.GetCell(id)))
         Assert.All(Rows("CELLS"), Sub(r) Assert.False(Alt.GetCell(CStr(r.Attributes("ID"))).IsCollapsedCell))
