@@ -187,7 +187,7 @@ Public Class RemoveCells
                 End If
             Else
                 ' A declined row leaves the selection, so the delete after the loop keeps its feature.
-                pFeatSelection.SelectFeatures(New QueryFilter With {.WhereClause = "FID = " & pRow.OID}, esriSelectionResultEnum.esriSelectionResultSubtract, False)
+                pSelectionSet.RemoveList(1, pRow.OID)
             End If
             pRow = pCursor.NextRow
         Loop

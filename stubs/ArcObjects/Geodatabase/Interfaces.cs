@@ -144,6 +144,7 @@ namespace ESRI.ArcGIS.Geodatabase
     {
         void Search(IQueryFilter filter, bool recycling, ref ICursor cursor);
         int Count { get; }
+        void RemoveList(int count, ref int OIDList);   // managed callers pass one id
     }
 
     public interface IDataset

@@ -320,6 +320,7 @@ namespace ESRI.ArcGIS.Geodatabase
         public int Count { get { return Live().Count(); } }
         public void Add(int oid) { ids.Add(oid); }
         public void Remove(int oid) { ids.Remove(oid); }
+        public void RemoveList(int count, ref int OIDList) { ids.Remove(OIDList); }
         public IEnumerable<int> OIDs { get { return Live().Select(f => f.OID).ToList(); } }
     }
 
