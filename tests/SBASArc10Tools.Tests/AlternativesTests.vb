@@ -17,7 +17,7 @@ Public Class AlternativesTests
     End Function
 
     ''' <summary>AltSave's form: the alternative chosen, the path typed, Save pressed.</summary>
-    Private Shared Sub Save(alt As String, path As String)
+    Friend Shared Sub Save(alt As String, path As String)
         Click(Of AltSave)()
         Dim form = Dialogs.OpenForm(Of frmAltSave)()
         form.cmbAlt.Text = alt

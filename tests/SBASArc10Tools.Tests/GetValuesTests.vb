@@ -25,15 +25,6 @@ Public Class GetValuesTests
         Host.SelectFeatures(where)
     End Sub
 
-    ''' <summary>AltSave's form: the alternative chosen, the path typed, Save pressed.</summary>
-    Private Shared Sub Save(alt As String, path As String)
-        Click(Of AltSave)()
-        Dim form = Dialogs.OpenForm(Of frmAltSave)()
-        form.cmbAlt.Text = alt
-        form.tbFile.Text = path
-        form.btnSave.PerformClick()
-    End Sub
-
     ''' <summary>The engine's own flux dialog answered with Q, as the user sets it there.</summary>
     Private Shared Sub SetQ(altName As String, fluxId As String, q As String)
         Dim status As Short
@@ -78,7 +69,7 @@ Public Class GetValuesTests
         Host.SelectAllGraphics()
         Click(Of ConvertGraphicsToLayer)(Budget.NewBudget(IO.Path.Combine(folder, "MACRO.shp"), cells.Name))
         Budget.Fluxes(folder, "FLUXES", "LINESTRING(5 5,25 5)")
-        Save("ALT", folder & "/ALT.sbd")
+        AlternativesTests.Save("ALT", folder & "/ALT.sbd")
         Budget.Cells(folder, "LATER", C)
         Fresh()
         Host.Application.AddDataPrompt = Function() {folder & "/MACRO.shp", folder & "/FLUXES.shp", folder & "/LATER.shp"}
@@ -96,13 +87,13 @@ Public Class GetValuesTests
     Public Sub SaveWritesTheNewPathIntoTheLayersInTheMapAndNotIntoALayerTakenOutOfIt()
         Dim cells = Budget.Cells(folder, "CELLS", A)
         Budget.Fluxes(folder, "FLUXES", AtoB)
-        Save("ALT", folder & "/ALT.sbd")
+        AlternativesTests.Save("ALT", folder & "/ALT.sbd")
         Host.Map.DeleteLayer(cells)
         Dim coast = IO.Path.Combine(folder, "COAST.shp")
         Shapefile.WriteAllFeatures({New Feature(New NetTopologySuite.IO.WKTReader().Read("LINESTRING(0 20,30 20)"), New AttributesTable From {{"NAME", "coast"}})}, coast)
         Host.AddData({coast})
 
-        Save("ALT", folder & "/MOVED.sbd")
+        AlternativesTests.Save("ALT", folder & "/MOVED.sbd")
         Assert.Equal(folder & "/MOVED.sbd", CStr(Rows("FLUXES").Single().Attributes("SBAS_FILE")))
         Assert.Equal(folder & "/ALT.sbd", CStr(Rows("CELLS").Single().Attributes("SBAS_FILE")))
     End Sub
