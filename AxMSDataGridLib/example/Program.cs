@@ -1,4 +1,4 @@
-// Example for 003: a handler vetoes a delete, and the multicaster hands its cancel back to the control's call.
+// Example for AxMSDataGridLib: a handler vetoes a delete, and the multicaster hands its cancel back to the control's call.
 using System;
 using AxMSDataGridLib;
 
