@@ -20,11 +20,9 @@ namespace SBAS2001 {
 
 		// Finds the connection point and creates the sink list.
 		private void Init() {
-			ComTypes.IConnectionPoint tmp = null;
 			// Connection point for the Cell event interface, looked up on the first add.
-			Guid g = new Guid(new byte[] { 0x7f, 0x6d, 0xeb, 0xe9, 0xa2, 0x85, 0x7e, 0x4e, 0x8a, 0x82, 0x8c, 0xfa, 0x16, 0xbe, 0x1b, 0x9e } /* {E9EB6D7F-85A2-4E7E-8A82-8CFA16BE1B9E} */ );
-			m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
-			m_ConnectionPoint = tmp;
+			Guid g = typeof(__Cell).GUID;
+			m_ConnectionPointContainer.FindConnectionPoint(ref g, out m_ConnectionPoint);
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 
@@ -33,17 +31,14 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_BlinkFlux (__Cell_BlinkFluxEventHandler a) {
 			__Cell_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __Cell_SinkHelper();
-				cookie           = 0;
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_BlinkFluxDelegate = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -66,7 +61,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								// Cleared so a later add calls Init and finds the connection point
 								// again.
 								m_ConnectionPoint = null;

@@ -20,11 +20,9 @@ namespace SBAS2001 {
 
 		// Finds the connection point and creates the sink list.
 		private void Init() {
-			ComTypes.IConnectionPoint tmp = null;
 			// Connection point for the Dependencies event interface, looked up on the first add.
-			Guid g = new Guid(new byte[] { 0x43, 0x79, 0xa5, 0x48, 0xd8, 0x2c, 0x4b, 0x43, 0x80, 0x79, 0x28, 0x42, 0xf1, 0x94, 0x04, 0x32 } /* {48A57943-2CD8-434B-8079-2842F1940432} */ );
-			m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
-			m_ConnectionPoint = tmp;
+			Guid g = typeof(__Dependencies).GUID;
+			m_ConnectionPointContainer.FindConnectionPoint(ref g, out m_ConnectionPoint);
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 
@@ -33,19 +31,16 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_Update (__Dependencies_UpdateEventHandler a) {
 			__Dependencies_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __Dependencies_SinkHelper();
-				cookie           = 0;
 				// If Advise throws, the handler is not stored, so list entries match live
 				// advisories.
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_UpdateDelegate  = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -68,7 +63,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								// Both fields cleared together, so the next add re-runs Init.
 								m_ConnectionPoint = null;
 								m_aEventSinkHelpers = null;

@@ -20,13 +20,11 @@ namespace SBAS2001 {
 
 		// Finds the connection point and creates the sink list.
 		private void Init() {
-			ComTypes.IConnectionPoint tmp = null;
-			Guid g = new Guid(new byte[] { 0x4c, 0xf5, 0x10, 0x4f, 0x60, 0x9c, 0xc0, 0x46, 0xb3, 0xcc, 0x92, 0x39, 0x01, 0xee, 0x80, 0x5a } /* {4F10F54C-9C60-46C0-B3CC-923901EE805A} */ );
+			Guid g = typeof(__Flux).GUID;
 			// Looks up the connection point for the event interface identified by g;
 			// FindConnectionPoint throws if the object does not support it, leaving the provider
 			// uninitialised.
-			m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
-			m_ConnectionPoint = tmp;
+			m_ConnectionPointContainer.FindConnectionPoint(ref g, out m_ConnectionPoint);
 			// The sink list is created only together with the connection point, so both are null
 			// or both are set.
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -38,19 +36,16 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_Changed (__Flux_ChangedEventHandler a) {
 			__Flux_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __Flux_SinkHelper();
-				cookie           = 0;
 				// Advise runs before the delegate and list entry are set; if it throws, nothing is
 				// added and the list stays unchanged.
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_ChangedDelegate = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -73,7 +68,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								// Clearing both fields makes the next add call Init again and
 								// obtain a fresh connection point.
 								m_ConnectionPoint = null;

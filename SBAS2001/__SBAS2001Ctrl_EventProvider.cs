@@ -20,12 +20,10 @@ namespace SBAS2001 {
 
 		// Finds the connection point and creates the sink list.
 		private void Init() {
-			ComTypes.IConnectionPoint tmp = null;
 			// All five events of this interface share one connection point and one sink list,
 			// found on the first add of any event.
-			Guid g = new Guid(new byte[] { 0xdb, 0x34, 0xb0, 0xfb, 0x6d, 0xb0, 0xf3, 0x49, 0x9e, 0xdd, 0xee, 0x18, 0x89, 0xd9, 0x1e, 0x1c } /* {FBB034DB-B06D-49F3-9EDD-EE1889D91E1C} */ );
-			m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
-			m_ConnectionPoint = tmp;
+			Guid g = typeof(__SBAS2001Ctrl).GUID;
+			m_ConnectionPointContainer.FindConnectionPoint(ref g, out m_ConnectionPoint);
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 
@@ -35,18 +33,15 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_FormCellPropsApplied (__SBAS2001Ctrl_FormCellPropsAppliedEventHandler a) {
 			__SBAS2001Ctrl_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __SBAS2001Ctrl_SinkHelper();
-				cookie           = 0;
 				// If Advise throws, the handler is not stored and the list stays as it was.
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_FormCellPropsAppliedDelegate = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -69,7 +64,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								// Reset so the next add of any event runs Init again.
 								m_ConnectionPoint = null;
 								m_aEventSinkHelpers = null;
@@ -87,17 +82,14 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_Applied (__SBAS2001Ctrl_AppliedEventHandler a) {
 			__SBAS2001Ctrl_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __SBAS2001Ctrl_SinkHelper();
-				cookie           = 0;
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_AppliedDelegate = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -120,7 +112,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								m_ConnectionPoint = null;
 								m_aEventSinkHelpers = null;
 							}
@@ -135,17 +127,14 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_FormSummaryApplied (__SBAS2001Ctrl_FormSummaryAppliedEventHandler a) {
 			__SBAS2001Ctrl_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __SBAS2001Ctrl_SinkHelper();
-				cookie           = 0;
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_FormSummaryAppliedDelegate = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -167,7 +156,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								m_ConnectionPoint = null;
 								m_aEventSinkHelpers = null;
 							}
@@ -182,17 +171,14 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_FormQPropsApplied (__SBAS2001Ctrl_FormQPropsAppliedEventHandler a) {
 			__SBAS2001Ctrl_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __SBAS2001Ctrl_SinkHelper();
-				cookie           = 0;
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_FormQPropsAppliedDelegate = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -214,7 +200,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								m_ConnectionPoint = null;
 								m_aEventSinkHelpers = null;
 							}
@@ -229,17 +215,14 @@ namespace SBAS2001 {
 		/// </summary>
 		public void add_BlinkFlux (__SBAS2001Ctrl_BlinkFluxEventHandler a) {
 			__SBAS2001Ctrl_SinkHelper handler;
-			int cookie;
 			lock(this) {
 				if(m_ConnectionPoint == null) {
 					Init();
 				}
 				handler          = new __SBAS2001Ctrl_SinkHelper();
-				cookie           = 0;
-				m_ConnectionPoint.Advise((object)handler, out cookie);
-				handler.m_dwCookie        = cookie;
+				m_ConnectionPoint.Advise(handler, out handler.m_dwCookie);
 				handler.m_BlinkFluxDelegate = a;
-				m_aEventSinkHelpers.Add((object)handler);
+				m_aEventSinkHelpers.Add(handler);
 			}
 		}
 
@@ -261,7 +244,7 @@ namespace SBAS2001 {
 							// COM connection point.
 							if(count <= 1) {
 								// Release the connection point and free it.
-								System.Runtime.InteropServices.Marshal.ReleaseComObject((object)m_ConnectionPoint);
+								System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
 								m_ConnectionPoint = null;
 								m_aEventSinkHelpers = null;
 							}
