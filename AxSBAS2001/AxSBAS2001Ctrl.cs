@@ -17,15 +17,15 @@ namespace AxSBAS2001
     public partial class AxSBAS2001Ctrl : System.Windows.Forms.AxHost
     {
         /// <summary>
-        /// Typed interface onto the live control; it stays null until AttachInterfaces has run, so
-        /// every member below first checks it and throws InvalidActiveXStateException instead of
-        /// failing with a null reference.
+        /// Typed interface onto the live control; it stays null until AttachInterfaces (or EndInit,
+        /// for a managed engine) has set it, so every member below first checks it and throws
+        /// InvalidActiveXStateException instead of failing with a null reference.
         /// </summary>
         private SBAS2001._SBAS2001Ctrl ocx;
         
         /// <summary>
         /// Receives the control's outgoing calls and turns each into a .NET event on this host; it
-        /// is created only in CreateSink.
+        /// is created in CreateSink, or in EndInit when a managed engine is attached.
         /// </summary>
         private AxSBAS2001CtrlEventMulticaster eventMulticaster;
         
@@ -325,8 +325,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("MassForceBalance", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short retVal = this.ocx.MassForceBalance();
-            return retVal;
+            return this.ocx.MassForceBalance();
         }
         
         public virtual short MassDepend()
@@ -335,8 +334,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("MassDepend", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short retVal = this.ocx.MassDepend();
-            return retVal;
+            return this.ocx.MassDepend();
         }
         
         public virtual void EditCollapsedCellProps(string id, ref short status)
@@ -367,8 +365,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SaveData", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.SaveData(fileName);
-            return retVal;
+            return this.ocx.SaveData(fileName);
         }
         
         public virtual bool LoadData(string fileName)
@@ -377,8 +374,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LoadData", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.LoadData(fileName);
-            return retVal;
+            return this.ocx.LoadData(fileName);
         }
         
         /// <summary>
@@ -391,8 +387,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CreateAlternative", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retVal = this.ocx.CreateAlternative(label, ref success);
-            return retVal;
+            return this.ocx.CreateAlternative(label, ref success);
         }
         
         /// <summary>
@@ -405,8 +400,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CopyAlternative", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retVal = this.ocx.CopyAlternative(sourceId, destinationLabel, ref success);
-            return retVal;
+            return this.ocx.CopyAlternative(sourceId, destinationLabel, ref success);
         }
         
         public virtual void Clear()
@@ -424,8 +418,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("RemoveAlternative", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.RemoveAlternative(id);
-            return retVal;
+            return this.ocx.RemoveAlternative(id);
         }
         
         public virtual SBAS2001.Alternative GetAlternative(string id)
@@ -434,8 +427,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetAlternative", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            SBAS2001.Alternative retVal = this.ocx.GetAlternative(id);
-            return retVal;
+            return this.ocx.GetAlternative(id);
         }
         
         public virtual int GetNumberAlternatives()
@@ -444,8 +436,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetNumberAlternatives", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetNumberAlternatives();
-            return retVal;
+            return this.ocx.GetNumberAlternatives();
         }
         
         /// <summary>
@@ -458,8 +449,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SetCurrentAlternative", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            SBAS2001.Alternative retVal = this.ocx.SetCurrentAlternative(id);
-            return retVal;
+            return this.ocx.SetCurrentAlternative(id);
         }
         
         public virtual bool AddCollapsedCell(string parentCellId, string collapsedCellId)
@@ -468,8 +458,7 @@ namespace AxSBAS2001
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AddCollapsedCell", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.AddCollapsedCell(parentCellId, collapsedCellId);
-            return retVal;
+            return this.ocx.AddCollapsedCell(parentCellId, collapsedCellId);
         }
         
         /// <summary>
@@ -689,32 +678,27 @@ namespace AxSBAS2001
         /// </summary>
         public virtual void FormCellPropsApplied(string cellId)
         {
-            __SBAS2001Ctrl_FormCellPropsAppliedEvent e = new __SBAS2001Ctrl_FormCellPropsAppliedEvent(cellId);
-            this.parent.RaiseOnFormCellPropsApplied(this.parent, e);
+            this.parent.RaiseOnFormCellPropsApplied(this.parent, new __SBAS2001Ctrl_FormCellPropsAppliedEvent(cellId));
         }
 
         public virtual void Applied(string fluxId)
         {
-            __SBAS2001Ctrl_AppliedEvent e = new __SBAS2001Ctrl_AppliedEvent(fluxId);
-            this.parent.RaiseOnApplied(this.parent, e);
+            this.parent.RaiseOnApplied(this.parent, new __SBAS2001Ctrl_AppliedEvent(fluxId));
         }
 
         public virtual void FormSummaryApplied(string alternativeId)
         {
-            __SBAS2001Ctrl_FormSummaryAppliedEvent e = new __SBAS2001Ctrl_FormSummaryAppliedEvent(alternativeId);
-            this.parent.RaiseOnFormSummaryApplied(this.parent, e);
+            this.parent.RaiseOnFormSummaryApplied(this.parent, new __SBAS2001Ctrl_FormSummaryAppliedEvent(alternativeId));
         }
 
         public virtual void FormQPropsApplied(string fluxId)
         {
-            __SBAS2001Ctrl_FormQPropsAppliedEvent e = new __SBAS2001Ctrl_FormQPropsAppliedEvent(fluxId);
-            this.parent.RaiseOnFormQPropsApplied(this.parent, e);
+            this.parent.RaiseOnFormQPropsApplied(this.parent, new __SBAS2001Ctrl_FormQPropsAppliedEvent(fluxId));
         }
 
         public virtual void BlinkFlux(string fluxId)
         {
-            __SBAS2001Ctrl_BlinkFluxEvent e = new __SBAS2001Ctrl_BlinkFluxEvent(fluxId);
-            this.parent.RaiseOnBlinkFlux(this.parent, e);
+            this.parent.RaiseOnBlinkFlux(this.parent, new __SBAS2001Ctrl_BlinkFluxEvent(fluxId));
         }
     }
 }
