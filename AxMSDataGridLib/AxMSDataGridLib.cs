@@ -336,59 +336,45 @@ namespace AxMSDataGridLib
         /** Implements MSDataGridLib.DDataGridEvents.SplitChange
         */
         public virtual void SplitChange() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
             // Events that carry no values get a plain EventArgs, and nothing is read back after
             // the raise.
-            parent.RaiseOnSplitChange(parent, e);
+            parent.RaiseOnSplitChange(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.Click
         */
         public virtual void Click() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
-            parent.RaiseOnClickEvent(parent, e);
+            parent.RaiseOnClickEvent(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.AfterColEdit
         */
         public virtual void AfterColEdit(short colIndex) {
-            // Create event holder
-            DDataGridEvents_AfterColEditEvent e = new DDataGridEvents_AfterColEditEvent(colIndex);
-            parent.RaiseOnAfterColEdit(parent, e);
+            parent.RaiseOnAfterColEdit(parent, new DDataGridEvents_AfterColEditEvent(colIndex));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.AfterColUpdate
         */
         public virtual void AfterColUpdate(short colIndex) {
-            // Create event holder
-            DDataGridEvents_AfterColUpdateEvent e = new DDataGridEvents_AfterColUpdateEvent(colIndex);
-            parent.RaiseOnAfterColUpdate(parent, e);
+            parent.RaiseOnAfterColUpdate(parent, new DDataGridEvents_AfterColUpdateEvent(colIndex));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.AfterDelete
         */
         public virtual void AfterDelete() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
-            parent.RaiseOnAfterDelete(parent, e);
+            parent.RaiseOnAfterDelete(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.AfterInsert
         */
         public virtual void AfterInsert() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
-            parent.RaiseOnAfterInsert(parent, e);
+            parent.RaiseOnAfterInsert(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.AfterUpdate
         */
         public virtual void AfterUpdate() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
-            parent.RaiseOnAfterUpdate(parent, e);
+            parent.RaiseOnAfterUpdate(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.BeforeColEdit
@@ -447,25 +433,19 @@ namespace AxMSDataGridLib
         /** Implements MSDataGridLib.DDataGridEvents.ButtonClick
         */
         public virtual void ButtonClick(short colIndex) {
-            // Create event holder
-            DDataGridEvents_ButtonClickEvent e = new DDataGridEvents_ButtonClickEvent(colIndex);
-            parent.RaiseOnButtonClick(parent, e);
+            parent.RaiseOnButtonClick(parent, new DDataGridEvents_ButtonClickEvent(colIndex));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.Change
         */
         public virtual void Change() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
-            parent.RaiseOnChange(parent, e);
+            parent.RaiseOnChange(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.ColEdit
         */
         public virtual void ColEdit(short colIndex) {
-            // Create event holder
-            DDataGridEvents_ColEditEvent e = new DDataGridEvents_ColEditEvent(colIndex);
-            parent.RaiseOnColEdit(parent, e);
+            parent.RaiseOnColEdit(parent, new DDataGridEvents_ColEditEvent(colIndex));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.ColResize
@@ -482,9 +462,7 @@ namespace AxMSDataGridLib
         /** Implements MSDataGridLib.DDataGridEvents.DblClick
         */
         public virtual void DblClick() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
-            parent.RaiseOnDblClick(parent, e);
+            parent.RaiseOnDblClick(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.Error
@@ -503,9 +481,7 @@ namespace AxMSDataGridLib
         /** Implements MSDataGridLib.DDataGridEvents.HeadClick
         */
         public virtual void HeadClick(short colIndex) {
-            // Create event holder
-            DDataGridEvents_HeadClickEvent e = new DDataGridEvents_HeadClickEvent(colIndex);
-            parent.RaiseOnHeadClick(parent, e);
+            parent.RaiseOnHeadClick(parent, new DDataGridEvents_HeadClickEvent(colIndex));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.KeyDown
@@ -545,33 +521,25 @@ namespace AxMSDataGridLib
         /** Implements MSDataGridLib.DDataGridEvents.MouseMove
         */
         public virtual void MouseMove(short button, short shift, int x, int y) {
-            // Create event holder
-            DDataGridEvents_MouseMoveEvent e = new DDataGridEvents_MouseMoveEvent(button, shift, x, y);
-            parent.RaiseOnMouseMoveEvent(parent, e);
+            parent.RaiseOnMouseMoveEvent(parent, new DDataGridEvents_MouseMoveEvent(button, shift, x, y));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.MouseDown
         */
         public virtual void MouseDown(short button, short shift, int x, int y) {
-            // Create event holder
-            DDataGridEvents_MouseDownEvent e = new DDataGridEvents_MouseDownEvent(button, shift, x, y);
-            parent.RaiseOnMouseDownEvent(parent, e);
+            parent.RaiseOnMouseDownEvent(parent, new DDataGridEvents_MouseDownEvent(button, shift, x, y));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.MouseUp
         */
         public virtual void MouseUp(short button, short shift, int x, int y) {
-            // Create event holder
-            DDataGridEvents_MouseUpEvent e = new DDataGridEvents_MouseUpEvent(button, shift, x, y);
-            parent.RaiseOnMouseUpEvent(parent, e);
+            parent.RaiseOnMouseUpEvent(parent, new DDataGridEvents_MouseUpEvent(button, shift, x, y));
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.OnAddNew
         */
         public virtual void OnAddNew() {
-            // Create event holder
-            System.EventArgs e = new System.EventArgs();
-            parent.RaiseOnOnAddNew(parent, e);
+            parent.RaiseOnOnAddNew(parent, new System.EventArgs());
         }
         
         /** Implements MSDataGridLib.DDataGridEvents.RowColChange
