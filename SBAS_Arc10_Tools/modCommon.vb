@@ -185,28 +185,25 @@ ErrHand:
         ' cast and returns Nothing after logging.
         Dim j As Int16
         '**************************************************************************************************
-        Dim s3Dmap = singletonSBAS.Map, k As Int16, pCompLayer As ESRI.ArcGIS.Carto.ICompositeLayer
+        Dim pMap = singletonSBAS.Map, k As Int16, pCompLayer As ESRI.ArcGIS.Carto.ICompositeLayer
         Dim pCurGrpLayer As ESRI.ArcGIS.Carto.IGroupLayer
         Dim pFeatLayer As ESRI.ArcGIS.Carto.IFeatureLayer = Nothing
-        Dim pLayer As ESRI.ArcGIS.Carto.ILayer
         Dim pTmpLayer As ESRI.ArcGIS.Carto.ILayer
-        For j = 0 To s3Dmap.LayerCount - 1
-            If (TypeOf s3Dmap.Layer(j) Is ESRI.ArcGIS.Carto.IGroupLayer) Then
-                pCurGrpLayer = s3Dmap.Layer(j)
+        For j = 0 To pMap.LayerCount - 1
+            If (TypeOf pMap.Layer(j) Is ESRI.ArcGIS.Carto.IGroupLayer) Then
+                pCurGrpLayer = pMap.Layer(j)
                 pCompLayer = pCurGrpLayer
                 For k = 0 To pCompLayer.Count - 1
                     pTmpLayer = pCompLayer.Layer(k)
                     If (Trim(pTmpLayer.Name) = Trim(strLayerName)) Then
-                        pLayer = pTmpLayer
-                        pFeatLayer = pLayer
+                        pFeatLayer = pTmpLayer
                         GetLayerbyName = pFeatLayer
                         Exit Function
                     End If
                 Next
             Else
-                If (Trim(s3Dmap.Layer(j).Name) = Trim(strLayerName)) Then
-                    pLayer = s3Dmap.Layer(j)
-                    pFeatLayer = pLayer
+                If (Trim(pMap.Layer(j).Name) = Trim(strLayerName)) Then
+                    pFeatLayer = pMap.Layer(j)
                     GetLayerbyName = pFeatLayer
                     Exit Function
                 End If
@@ -249,7 +246,7 @@ ErrHand:
         ' name must be at least four characters long or Left raises an error.
         strTempName = Left(strFileName, Len(strFileName) - 4)
 
-        'create feature class name for export output
+        'find a file name not yet used
         i = 1
         Dim bTestFile As Boolean
         bTestFile = True
@@ -645,18 +642,18 @@ ErrHand:
     End Function
 
 
-    Public Function isWord(ByRef str_Renamed As String) As Boolean
+    Public Function isWord(ByRef strText As String) As Boolean
 
-        isWord = 0
+        isWord = False
 
-        If str_Renamed Is System.DBNull.Value.ToString Then Exit Function
-        If Len(str_Renamed) = 0 Then Exit Function
+        If strText Is System.DBNull.Value.ToString Then Exit Function
+        If Len(strText) = 0 Then Exit Function
 
         ' Under VB's default binary comparison only the ASCII letters A–Z and a–z pass. For
         ' example, "x1" gives True and "3rd" gives False.
-        If (Mid(str_Renamed, 1, 1) >= "A" And Mid(str_Renamed, 1, 1) <= "Z") = True Then
+        If (Mid(strText, 1, 1) >= "A" And Mid(strText, 1, 1) <= "Z") = True Then
             isWord = True
-        ElseIf (Mid(str_Renamed, 1, 1) >= "a" And Mid(str_Renamed, 1, 1) <= "z") = True Then
+        ElseIf (Mid(strText, 1, 1) >= "a" And Mid(strText, 1, 1) <= "z") = True Then
             isWord = True
         Else
             isWord = False
@@ -684,7 +681,7 @@ ErrHand:
         Dim pEdit As ESRI.ArcGIS.Editor.IEditLayers
         Dim pEditor As ESRI.ArcGIS.Editor.IEditor
         Dim pFeature As ESRI.ArcGIS.Geodatabase.IFeature = Nothing
-        Dim pFeaureCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
+        Dim pFeatureCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
         Dim pFeatureEdit As ESRI.ArcGIS.Geodatabase.IFeatureEdit
         Dim pFeatLayer As ESRI.ArcGIS.Carto.IFeatureLayer = Nothing
         Dim pFeatSel As ESRI.ArcGIS.Carto.IFeatureSelection
@@ -735,7 +732,7 @@ ErrHand:
                 For j As Int16 = 0 To pCompLayer.Count - 1
                     pTempLayer = pCompLayer.Layer(j)
 
-                    'is the layer a featurelayer?
+                    'is this the layer named strLayer?
                     If pTempLayer.Name = strLayer Then
                         pLayer = pTempLayer
                         pFeatLayer = pLayer
@@ -747,7 +744,7 @@ ErrHand:
                 Next
 
             Else
-                'is the layer a featurelayer?
+                'is this the layer named strLayer?
                 If pMap.Layer(i).Name = strLayer Then
                     pLayer = pMap.Layer(i)
                     pFeatLayer = pLayer
@@ -787,11 +784,11 @@ ErrHand:
                     'create enum
                     pEnumSelFeat = New ESRI.ArcGIS.esriSystem.SetClass
 
-                    'create enum
-                    pSS.Search(Nothing, False, pFeaureCursor)
+                    'open a cursor on the selection
+                    pSS.Search(Nothing, False, pFeatureCursor)
 
                     'add features to enumerator
-                    pFeature = pFeaureCursor.NextFeature
+                    pFeature = pFeatureCursor.NextFeature
                     Do Until pFeature Is Nothing
                         'refresh around feature
                         pInvalidArea.Add(pFeature)
@@ -804,7 +801,7 @@ ErrHand:
                         ' error goes to the handler and is logged.
                         NumberOfSelectedFeatures = NumberOfSelectedFeatures + 1
 
-                        pFeature = pFeaureCursor.NextFeature
+                        pFeature = pFeatureCursor.NextFeature
 
                     Loop
 
@@ -837,8 +834,8 @@ ErrHand:
 
         ' By this point StopEditing(True) has already saved and closed the session, even when
         ' nothing was deleted.
-        pFeaureCursor.Flush()   'release cursor lock
-        pFeaureCursor = Nothing
+        pFeatureCursor.Flush()   'release cursor lock
+        pFeatureCursor = Nothing
 
         pDoc.ActivatedView.Refresh()
 
@@ -1018,7 +1015,6 @@ ErrHand:
         Dim pCompLayer As ESRI.ArcGIS.Carto.ICompositeLayer, pGroupLayer As ESRI.ArcGIS.Carto.IGroupLayer
         Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument = singletonSBAS.Doc
         Dim pMap = pDoc.FocusMap
-        Dim pGroupLayer2 = Nothing
         Dim pTempLayer As ESRI.ArcGIS.Carto.ILayer
         For j = 0 To pMap.LayerCount - 1
             If TypeOf pMap.Layer(j) Is ESRI.ArcGIS.Carto.IGroupLayer Then
@@ -1027,14 +1023,12 @@ ErrHand:
                 For k = 0 To pCompLayer.Count() - 1
                     pTempLayer = pCompLayer.Layer(k)
                     If pTempLayer.Name = strName Then
-                        pGroupLayer2 = pTempLayer
                         SetLayerbyName = pTempLayer
                     End If
                 Next
             Else
                 If pMap.Layer(j).Name = strName Then
-                    pGroupLayer2 = pMap.Layer(j)
-                    SetLayerbyName = pGroupLayer2
+                    SetLayerbyName = pMap.Layer(j)
                 End If
             End If
         Next j
