@@ -268,7 +268,7 @@ CreateMacroLayer_Error:
 CreateMicroLayer_Error:
         ' Error -2147220653 is treated as a file that already exists. After the prompt, Resume
         ' runs the failing statement again with the new layer name.
-        If Err.Number = "-2147220653" Then 'File Already Exists
+        If Err.Number = -2147220653 Then 'File Already Exists
             MsgBox("File of same name already exists.  Please use other filename.", MsgBoxStyle.Critical, "Duplicate Filename")
             alternateLayerName = InputBox("Enter Name for new Layer/Sediment Budget", "New Layer")
             Resume

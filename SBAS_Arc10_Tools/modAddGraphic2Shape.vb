@@ -101,7 +101,7 @@ Err:
       Dim pData As IDataset
       gUID.Value = "esriEditor.Editor"
       lUID.Value = "esriEditor.SketchTool"
-      pEditor = DirectCast(pApp.FindExtensionByCLSID(gUID), Editor)
+      pEditor = pApp.FindExtensionByCLSID(gUID)
 
       If pEditor.EditState = esriEditState.esriStateEditing Then
          Exit Sub
@@ -146,7 +146,7 @@ Err:
 
       Dim pAV As IActiveView = pMap
       Dim pGraphicsContainer As IGraphicsContainer = pAV.GraphicsContainer
-      Dim pGraphicsContainerSelect As IGraphicsContainerSelect = DirectCast(pGraphicsContainer, IGraphicsContainerSelect)
+      Dim pGraphicsContainerSelect As IGraphicsContainerSelect = pGraphicsContainer
       Dim pEnumElement As IEnumElement = pGraphicsContainerSelect.SelectedElements
 
       'Loop through each graphic
@@ -209,7 +209,7 @@ Err:
       pID = New UID
       lUID = New UID
       pID.Value = "esriEditor.Editor"
-      pEditor = DirectCast(pApp.FindExtensionByCLSID(pID), ESRI.ArcGIS.Editor.Editor)
+      pEditor = pApp.FindExtensionByCLSID(pID)
 
       If pEditor.EditState = esriEditState.esriStateEditing Then
          pEditor.StartOperation()

@@ -35,22 +35,19 @@ Module modAddShape2Map
       Dim pFeatureClass As IFeatureClass
       Dim pMap As IMap
       Dim pMxDoc As IMxDocument
-      Dim pDataSourceFactory As GUID
 
       'Use factory to open shapefile workspace
-      pDataSourceFactory = New GUID("{A06ADB96-D95C-11D1-AA81-00C04FA33A15}")
       pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
       pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(strPath, 0)
 
       'Open feature class
-      pDataSourceFactory = New GUID("{E663A651-8AAD-11D0-BEC7-00805F7C4268}")
       pFeatureLayer = New FeatureLayer
       pFeatureLayer.FeatureClass = pFeatureWorkspace.OpenFeatureClass(strFeatClass)
       pFeatureLayer.Name = pFeatureLayer.FeatureClass.AliasName
       pFeatureClass = pFeatureLayer.FeatureClass
 
       'Set map
-      pMxDoc = DirectCast(pApp.Document, ESRI.ArcGIS.ArcMapUI.MxDocument)
+      pMxDoc = pApp.Document
       pMap = pMxDoc.FocusMap
       pMap.AddLayer(pFeatureLayer)
       Exit Sub
@@ -58,7 +55,7 @@ Module modAddShape2Map
 Err:
       ' This error number only sets Status to False. Status is never set to True here, so a False
       ' left from an earlier call stays.
-      If Err.Number = "-2147467259" Then
+      If Err.Number = -2147467259 Then
          singletonSBAS.Status = False
          Exit Sub
       Else
@@ -87,10 +84,8 @@ Err:
       Dim pFeatureClass As IFeatureClass
       Dim pMap As IMap = Nothing
       Dim pMxDoc As IMxDocument
-      Dim pDataSourceFactory As GUID
 
       'Use factory to open shapefile workspace
-      pDataSourceFactory = New GUID("{A06ADB96-D95C-11D1-AA81-00C04FA33A15}")
       pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
       pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(strPath, 0)
 
@@ -101,7 +96,6 @@ Err:
       End If
 
       'Open feature class
-      pDataSourceFactory = New GUID("{E663A651-8AAD-11D0-BEC7-00805F7C4268}")
       pFeatureLayer = New FeatureLayer
       pFeatureLayer.FeatureClass = pFeatureWorkspace.OpenFeatureClass(strFeatureClassName)
       pFeatureLayer.Name = pFeatureLayer.FeatureClass.AliasName
@@ -114,7 +108,7 @@ Err:
       Exit Sub
 
 Err:
-      If Err.Number = "-2147467259" Then
+      If Err.Number = -2147467259 Then
          singletonSBAS.Status = False
          Exit Sub
       Else

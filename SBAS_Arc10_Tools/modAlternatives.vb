@@ -866,7 +866,7 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
-        If Err.Number = "91" Then
+        If Err.Number = 91 Then
             Layer = App.Layer(0)
             Resume Next
         End If

@@ -257,7 +257,7 @@ LocalError:
 LocalError:
         ' -2147467259 clears Status instead of logging, so callers can test Status for this
         ' failure.
-        If Err.Number = "-2147467259" Then
+        If Err.Number = -2147467259 Then
             singletonSBAS.Status = False
         Else
             ErrorHandling.WriteErrorMsg(CStr(Err.Number), Err.Description, "EditAltAttribute")

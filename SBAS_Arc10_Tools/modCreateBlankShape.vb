@@ -37,7 +37,7 @@ Module modCreateBlankShape
 
         Exit Sub
 L1:
-        If Err.Number = CDbl("-2147220655") Then
+        If Err.Number = -2147220655 Then
             strFileName = InputBox("Invalid File Name.  Please enter new name.", "Invalid Filename - Re-enter.")
             ' Resume Next continues with the statement after the one that failed; the re-entered
             ' name reaches the caller through ByRef strFileName.
@@ -161,19 +161,19 @@ L1:
 ' Every branch below but the first leaves the return value as Nothing, because the assignment at
 ' the end of the body is skipped; CreateBasicSBASLayer treats Nothing as failure.
 L0:
-        If Err.Number = CDbl("-2147220653") Then
+        If Err.Number = -2147220653 Then
             MsgBox("File of same name already exists in working directory.  Please use other filename.", MsgBoxStyle.Critical, "Duplicate Filename")
             ' The new name also goes back through ByRef strFileName; Resume tries the creation
             ' again with it.
             strFileName = InputBox("Enter Name for new Layer.", "New Layer")
             Resume
-        ElseIf Err.Number = CDbl("-2147220655") Then
+        ElseIf Err.Number = -2147220655 Then
             strFileName = InputBox("Invalid File Name.  Please enter new name.", "Invalid Filename - Re-enter.")
             ' CreateNewShape reads the selected graphic type again and starts over with the new
             ' name; its result does not become the return value of this call.
             CreateNewShape(strFolder, strFileName)
             'If File Not Loaded properly, essentially exit function.
-        ElseIf Err.Number = CDbl("-2147467259") Then
+        ElseIf Err.Number = -2147467259 Then
             ' Status False is the signal to users of the singleton that the layer did not load; no
             ' message is shown for this code.
             singletonSBAS.Status = False

@@ -305,8 +305,8 @@ ErrHandler:
         ' Errors 91 and 13 end the edit without a message. They arise from the missing-object and
         ' type-conversion cases noted above, such as an empty layer or a non-numeric layer ID
         ' part.
-        If Err.Number = "91" Or Err.Number = 13 Then Exit Sub
-        If Err.Number = "2177220971" Then 'layer in toc no long exists in data frame.  Cannot determine ID. (most likely deleted at some point)
+        If Err.Number = 91 Or Err.Number = 13 Then Exit Sub
+        If Err.Number = 2177220971 Then 'layer in toc no long exists in data frame.  Cannot determine ID. (most likely deleted at some point)
             MsgBox("A Layer that was used to create this sediment budget does not exist in the table of contents.  Please add in this missing layer and try again.", vbCritical, "Missing Budget Layer")
             Exit Sub
         End If

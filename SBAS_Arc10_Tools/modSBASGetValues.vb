@@ -363,7 +363,7 @@ L0:
             Resume Next
 
         End If
-        If Err.Number = "-2147217327" Then Exit Sub
+        If Err.Number = -2147217327 Then Exit Sub
         WriteErrorMsg(CStr(Err.Number), Err.Description, "StoreResidual")
     End Sub
     ''' <summary>
@@ -548,7 +548,7 @@ L0:
         ' logging.
         If Err.Number = 91 Then
             SBASFileFromLayer = "empty"
-        ElseIf Err.Number = "5" Or Err.Number = "-2147216086" Then
+        ElseIf Err.Number = 5 Or Err.Number = -2147216086 Then
 
         Else
             WriteErrorMsg(CStr(Err.Number), Err.Description, "SBASFileFromLayer")

@@ -89,8 +89,7 @@ namespace ESRI.ArcGIS.ArcMapUI
         public IExtension FindExtensionByCLSID(IUID extensionCLSID)
         {
             var id = Convert.ToString(extensionCLSID?.Value);
-            return string.Equals(id, "esriEditor.Editor", StringComparison.OrdinalIgnoreCase) ||
-                   string.Equals(id, "esriCore.Editor", StringComparison.OrdinalIgnoreCase) ? Editor : null;
+            return string.Equals(id, "esriEditor.Editor", StringComparison.OrdinalIgnoreCase) ? Editor : null;
         }
 
         // Host side (and Add Data): opens a shapefile as a feature layer named after the file and adds it at the top of the focus map.
