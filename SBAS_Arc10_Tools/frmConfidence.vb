@@ -198,7 +198,7 @@ Skip:
 
         Dim nResult As Integer
         Dim nConfidence As Short
-        Dim nLayerClass As Short
+        Dim nName As Short
         Dim lstItem As ListViewItem
         Dim pCursor As ICursor
         Dim pFeatClass As IFeatureClass
@@ -219,11 +219,11 @@ Skip:
         Do While Not pRow Is Nothing
             ' FindField returns -1 when the field is absent. Reading that index raises an error,
             ' which ends the fill at the message below.
-            nLayerClass = pRow.Fields.FindField(singletonSBAS.NameFld)
+            nName = pRow.Fields.FindField(singletonSBAS.NameFld)
             nConfidence = pRow.Fields.FindField(singletonSBAS.ConfidenceFld)
             lstItem = New ListViewItem
             lstItem.Tag = pRow.Value(nConfidence)
-            lstItem.Text = pRow.Value(nLayerClass)
+            lstItem.Text = pRow.Value(nName)
             nResult = lstValues.Items.Add(lstItem)
             pRow = pCursor.NextRow
         Loop

@@ -415,7 +415,6 @@ Public Class frmSingletonSBAS
    Function GetMapFromArcMap(ByVal application As IApplication) As ESRI.ArcGIS.Carto.IMap
       Dim pMxDocument As ESRI.ArcGIS.ArcMapUI.IMxDocument
       Dim pActiveView As ESRI.ArcGIS.Carto.IActiveView
-      Dim pMap As ESRI.ArcGIS.Carto.IMap
 
       ' There is no check for Nothing here, so a missing application throws and is left to the
       ' caller.
@@ -423,8 +422,7 @@ Public Class frmSingletonSBAS
       pActiveView = pMxDocument.ActiveView
       ' The focus map is the data frame that has focus in the active view, not necessarily the
       ' first map in the document.
-      pMap = pActiveView.FocusMap
-      Return pMap
+      Return pActiveView.FocusMap
    End Function
 
    Function GetMxDocumentFromArcMap(ByVal application As ESRI.ArcGIS.Framework.IApplication) As ESRI.ArcGIS.ArcMapUI.IMxDocument

@@ -22,7 +22,7 @@ Module modConfidence
 
   Public Sub ShowConfidenceLayer()
     ' Any runtime error, including a failed CShort or a Find that returns Nothing, jumps to
-    ' critical and is logged, not raised.
+    ' critical and is shown in a message box, not raised.
     On Error GoTo critical
 
     'Set the singleton form objects via the ROT
@@ -30,7 +30,7 @@ Module modConfidence
 
     Dim pApp As IApplication = singletonSBAS.App
     Dim pDoc As IMxDocument = singletonSBAS.Doc
-    Dim m_comman As ICommandItem
+    Dim pCommandItem As ICommandItem
     Dim pComLay As ICompositeLayer
     Dim pContView As IContentsView
     Dim pGeoFeatLayer As IGeoFeatureLayer
@@ -90,12 +90,12 @@ Module modConfidence
     ' Both commands act on the ContextItem set above, so that must be assigned before they run.
     pUID.Value = "{18DF94D9-0F8A-11D2-94B1-080009EEBECB}"
     pUID.SubType = 10
-    m_comman = pApp.Document.CommandBars.Find(pUID, False, False)
-    m_comman.Execute()
+    pCommandItem = pApp.Document.CommandBars.Find(pUID, False, False)
+    pCommandItem.Execute()
 
     pUID.Value = "{A33D9407-7ED5-11D0-8D7C-0080C7A4557D}"
-    m_comman = pApp.Document.CommandBars.Find(pUID, False, False)
-    m_comman.Execute()
+    pCommandItem = pApp.Document.CommandBars.Find(pUID, False, False)
+    pCommandItem.Execute()
 
     For i = 0 To pMap.LayerCount - 1
       If TypeOf pMap.Layer(i) Is IGroupLayer Then

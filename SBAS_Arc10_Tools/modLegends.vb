@@ -107,12 +107,12 @@ Module modLegends
 
         Dim pColor As IColor
         Dim pMultiLayerLineSym As IMultiLayerLineSymbol
-        Dim pUniqueValRend As ISimpleRenderer
+        Dim pSimpleRenderer As ISimpleRenderer
         Dim pStyleGallery As IStyleGallery
         Dim pStyleGalleryEnum As IEnumStyleGalleryItem
         Dim pStyleGalleryItem As IStyleGalleryItem
         'Set up a simple renderer and symbol to draw the layer with
-        pUniqueValRend = New SimpleRenderer
+        pSimpleRenderer = New SimpleRenderer
         pStyleGallery = pMxDoc.StyleGallery
         pStyleGalleryEnum = pStyleGallery.Items("line symbols", "ESRI.Style", "arrowend")
         pStyleGalleryItem = pStyleGalleryEnum.Next
@@ -132,15 +132,15 @@ Module modLegends
         pColor = New RgbColor
         ' ColorTranslator.ToOle gives the red-low-byte integer that RgbColor.RGB expects. For
         ' black this is 0.
-        pColor.RGB = Convert.ToUInt32(ColorTranslator.ToOle(Color.Black))
+        pColor.RGB = ColorTranslator.ToOle(Color.Black)
 
         ' The width of 2 and the colour black apply to every layer of the multilayer arrow symbol.
         pMultiLayerLineSym.Width = 2
         pMultiLayerLineSym.Color = pColor
-        pUniqueValRend.Symbol = pMultiLayerLineSym
+        pSimpleRenderer.Symbol = pMultiLayerLineSym
 
         'Draw it
-        pGeoFLayer.Renderer = pUniqueValRend
+        pGeoFLayer.Renderer = pSimpleRenderer
         ' The layer is drawn straight away, and then the table of contents and the view are
         ' refreshed so the new legend shows.
         pGeoFLayer.Draw(esriDrawPhase.esriDPGeography, pSDisplay, pSDisplay.CancelTracker)
@@ -311,9 +311,9 @@ L0:
             Dim pBreaksProps As IClassBreaksUIProperties
             pBreaksProps = nClassBreaksRenderer
             pBreaksProps.ColorRamp = "Default_SBASCells"
-            pBreaksProps.Break(0) = -0.0001
-            pBreaksProps.Break(1) = 0
-            pBreaksProps.Break(2) = 100000000
+            pBreaksProps.LowBreak(0) = -0.0001
+            pBreaksProps.LowBreak(1) = 0
+            pBreaksProps.LowBreak(2) = 100000000
             pBreaksProps.ShowClassGaps = False
         End With
         pGeoFLayer.Renderer = nClassBreaksRenderer
@@ -478,9 +478,9 @@ L0:
             Dim pBreaksProps As IClassBreaksUIProperties
             pBreaksProps = nClassBreaksRenderer
             pBreaksProps.ColorRamp = "Default_SBASCells"
-            pBreaksProps.Break(0) = -0.0001
-            pBreaksProps.Break(1) = 0
-            pBreaksProps.Break(2) = 100000000
+            pBreaksProps.LowBreak(0) = -0.0001
+            pBreaksProps.LowBreak(1) = 0
+            pBreaksProps.LowBreak(2) = 100000000
             pBreaksProps.ShowClassGaps = False
         End With
 
@@ -595,7 +595,7 @@ L0:
 
     End Sub
 
-    Private Function GetFillSymbol(ByRef RGB_Renamed As Integer) As ISymbol
+    Private Function GetFillSymbol(ByRef nRGB As Integer) As ISymbol
         Dim pFillSym As ISimpleFillSymbol
         Dim pColor As IColor
         Dim pLineSym As ISimpleLineSymbol
@@ -611,9 +611,8 @@ L0:
         pColor = New RgbColor
 
         ' VB RGB puts red in the low byte, matching ArcObjects. For example, RGB(255, 153, 0) =
-        ' 255 + 153 * 256 = 39423. Values never exceed &HFFFFFF, so the conversion to UInt32 does
-        ' not overflow.
-        pColor.RGB = Convert.ToUInt32(RGB_Renamed)
+        ' 255 + 153 * 256 = 39423.
+        pColor.RGB = nRGB
         pLineSym.Color = pColor
         pFillSym.Outline = pLineSym
         GetFillSymbol = pFillSym

@@ -31,7 +31,7 @@ namespace ESRI.ArcGIS.Carto
     {
         string ColorRamp { get; set; }
         bool ShowClassGaps { get; set; }
-        double[] Break { get; }               // the add-in's name for the breaks shown in the properties dialog
+        double[] LowBreak { get; }            // the low break of each class shown in the properties dialog
     }
 
     public class ClassBreaksRenderer : IClassBreaksRenderer, IClassBreaksUIProperties, IFeatureRenderer
@@ -54,7 +54,7 @@ namespace ESRI.ArcGIS.Carto
         }
         public string ColorRamp { get; set; }
         public bool ShowClassGaps { get; set; }
-        double[] IClassBreaksUIProperties.Break => uiBreaks;
+        double[] IClassBreaksUIProperties.LowBreak => uiBreaks;
         public string[] Labels => Label.ToArray();
     }
 
