@@ -41,8 +41,8 @@ Public Class AddGraphics
 
         ' Get graphic container select for later use
         m_pMXDoc = m_pApp.Document
-        Dim pDoc = m_pMXDoc.ActiveView
-        Dim pGraphCont = pDoc.GraphicsContainer
+        Dim pActiveView = m_pMXDoc.ActiveView
+        Dim pGraphCont = pActiveView.GraphicsContainer
         m_pGraphContSel = pGraphCont
     End Sub
 

@@ -58,7 +58,7 @@ Public Class AltCopy
         Dim Index As Short
         Dim bolIsGroup As Boolean
         Dim cellLayerIndex As Short
-        Dim bolIsCellGroup As Boolean
+        Dim bolIsCellLayer As Boolean
         Dim thePath As String
 
         'check to see that an Alternative is already loaded or if this is the the first alternative,
@@ -93,14 +93,14 @@ Public Class AltCopy
                         ' The check takes the top-level index and the sublayer index, not the
                         ' layer object, so both must address the same layer held in pLayer.
                         If Check_IsSBASLayer(lyrIndex, True, sublayerIndex) Then
-                            bolIsCellGroup = Check_IsCellLayer(lyrIndex, True, sublayerIndex)
-                            If bolIsCellGroup = False Then
-                                'set arrows & only write graphic to database if coordinate count > 2
+                            bolIsCellLayer = Check_IsCellLayer(lyrIndex, True, sublayerIndex)
+                            If bolIsCellLayer = False Then
+                                'set arrows
                                 pFeatureLayer = pLayer
                                 ' pLayer is cast implicitly to a feature layer. A layer that is
                                 ' not one raises an error and leaves through the handler.
                                 Call ArrowAtEnd(pFeatureLayer)
-                            ElseIf bolIsCellGroup = True Then
+                            ElseIf bolIsCellLayer = True Then
                                 'set cell layer legend
                                 Call ApplyCellLegend(pLayer)
                             End If
@@ -108,13 +108,13 @@ Public Class AltCopy
                     Next 'loop through group layers
                 Else
                     If Check_IsSBASLayer(lyrIndex, False, 0) Then
-                        bolIsCellGroup = Check_IsCellLayer(lyrIndex, False, 0)
-                        If bolIsCellGroup = False Then
-                            'set arrows & only write graphic to database if coordinate count > 2
+                        bolIsCellLayer = Check_IsCellLayer(lyrIndex, False, 0)
+                        If bolIsCellLayer = False Then
+                            'set arrows
                             pFeatureLayer = pMap.Layer(lyrIndex)
                             Call ArrowAtEnd(pFeatureLayer)
-                        ElseIf bolIsCellGroup = True Then
-                            'only works if cell layer selected in TOC to set legends
+                        ElseIf bolIsCellLayer = True Then
+                            'set cell layer legend
                             pLayer = pMap.Layer(lyrIndex)
                             Call ApplyCellLegend(pLayer)
                         End If

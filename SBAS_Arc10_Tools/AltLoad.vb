@@ -48,7 +48,7 @@ Public Class AltLoad
         Dim Index As Short
         Dim bolIsGroup As Boolean
         Dim cellLayerIndex As Short
-        Dim bolIsCellGroup As Boolean
+        Dim bolIsCellLayer As Boolean
 
 
         pMxDoc = singletonSBAS.Doc
@@ -80,12 +80,12 @@ Public Class AltLoad
                     ' Layers are identified by top-level and sublayer index, so these must match
                     ' the layer held in pLayer.
                     If Check_IsSBASLayer(lyrIndex, True, sublayerIndex) Then
-                        bolIsCellGroup = Check_IsCellLayer(lyrIndex, True, sublayerIndex)
-                        If bolIsCellGroup = False Then
-                            'set arrows & only write graphic to database if coordinate count > 2
+                        bolIsCellLayer = Check_IsCellLayer(lyrIndex, True, sublayerIndex)
+                        If bolIsCellLayer = False Then
+                            'set arrows
                             pFeatureLayer = pLayer
                             Call ArrowAtEnd(pFeatureLayer)
-                        ElseIf bolIsCellGroup = True Then
+                        ElseIf bolIsCellLayer = True Then
                             'set cell layer legend
                             Call ApplyCellLegend(pLayer)
                         End If
@@ -94,13 +94,13 @@ Public Class AltLoad
             Else
                 ' Top-level layers are checked with the group flag False and sublayer index 0.
                 If Check_IsSBASLayer(lyrIndex, False, 0) Then
-                    bolIsCellGroup = Check_IsCellLayer(lyrIndex, False, 0)
-                    If bolIsCellGroup = False Then
-                        'set arrows & only write graphic to database if coordinate count > 2
+                    bolIsCellLayer = Check_IsCellLayer(lyrIndex, False, 0)
+                    If bolIsCellLayer = False Then
+                        'set arrows
                         pFeatureLayer = pMap.Layer(lyrIndex)
                         Call ArrowAtEnd(pFeatureLayer)
-                    ElseIf bolIsCellGroup = True Then
-                        'only works if cell layer selected in TOC to set legends
+                    ElseIf bolIsCellLayer = True Then
+                        'set cell layer legend
                         pLayer = pMap.Layer(lyrIndex)
                         Call ApplyCellLegend(pLayer)
                     End If

@@ -30,14 +30,14 @@ Public Class ConvertGraphicsToLayer
             Exit Sub
         End If
 
-        Dim lastAlt As Short
+        Dim intNumberAlternatives As Short
         Dim response As Object
         Dim fNewBudget As frmNewBudget
 
-        lastAlt = singletonSBAS.SBAS.GetNumberAlternatives()
+        intNumberAlternatives = singletonSBAS.SBAS.GetNumberAlternatives()
         'check if Alternative has been created
         'use loaded alternative if loaded
-        If lastAlt < 1 Then
+        If intNumberAlternatives < 1 Then
             'If No alternatives loaded user must create new alternative
             CreateAlternative()
         End If

@@ -57,7 +57,7 @@ Public Class LoadSBASLayer
         Dim oldLayerCount As Short
         Dim pFeatureLayer As IFeatureLayer
         Dim pLayer1 As ILayer
-        Dim bolIsCellGroup As Boolean
+        Dim bolIsCellLayer As Boolean
         Dim pID As UID = New UIDClass
 
         ' Defaults are reset before the dialog opens, so they are reset even when the user adds
@@ -93,12 +93,12 @@ Public Class LoadSBASLayer
                         ' Layers are identified by top-level and sublayer index, so these must
                         ' match the layer held in pLayer1.
                         If Check_IsSBASLayer(lyrIndex, True, sublayerIndex) Then
-                            bolIsCellGroup = Check_IsCellLayer(lyrIndex, True, sublayerIndex)
-                            If bolIsCellGroup = False Then
-                                'set arrows & only write graphic to database if coordinate count > 2
+                            bolIsCellLayer = Check_IsCellLayer(lyrIndex, True, sublayerIndex)
+                            If bolIsCellLayer = False Then
+                                'set arrows
                                 pFeatureLayer = pLayer1
                                 Call ArrowAtEnd(pFeatureLayer)
-                            ElseIf bolIsCellGroup = True Then
+                            ElseIf bolIsCellLayer = True Then
                                 'set cell layer legend
                                 Call ApplyCellLegend(pLayer1)
                             End If
@@ -106,13 +106,13 @@ Public Class LoadSBASLayer
                     Next 'loop through group layers
                 Else
                     If Check_IsSBASLayer(lyrIndex, False, 0) Then
-                        bolIsCellGroup = Check_IsCellLayer(lyrIndex, False, 0)
-                        If bolIsCellGroup = False Then
-                            'set arrows & only write graphic to database if coordinate count > 2
+                        bolIsCellLayer = Check_IsCellLayer(lyrIndex, False, 0)
+                        If bolIsCellLayer = False Then
+                            'set arrows
                             pFeatureLayer = pMap.Layer(lyrIndex)
                             Call ArrowAtEnd(pFeatureLayer)
-                        ElseIf bolIsCellGroup = True Then
-                            'only works if cell layer selected in TOC to set legends
+                        ElseIf bolIsCellLayer = True Then
+                            'set cell layer legend
                             Call ApplyCellLegend(pLayer)
                         End If
                     End If 'test if sbas layer

@@ -42,17 +42,15 @@ Friend Class frmAddCells
         ' new SBAS layers, the error routine will be called only if appropriate
         Dim OpMode As Boolean
         Dim i As Short
-        Dim strLayName As String
         Dim pOLayer As ILayer
         Dim pGComposite As ICompositeLayer
         Dim pGLayer As IGroupLayer
-        Dim pChildLayer As ILayer
         Dim pSubLayer As ILayer
-        Dim sMacroLay As String
+        Dim sGraphicType As String
         Dim strLayerType As String
         Dim strSelectedLayer As String = cmbBudget.Text
         Dim selAlternative As Alternative
-        Dim pLayAlt As ILayer
+        Dim pChildLayer As ILayer
 
         ' Entering cmbBudget enables the Add button before any layer is chosen, so an empty target
         ' has to be caught here.
@@ -89,7 +87,7 @@ Friend Class frmAddCells
                         pFeatureLayer = pLayer 'if the layer is a featurelayer
                         pDataset = pFeatureLayer.FeatureClass
                         If pFeatureLayer Is Nothing Then
-                            strLayName = MsgBox("Feature Layer not selected! Select Layer and try again.", MsgBoxStyle.Critical, "Nothing Selected")
+                            MsgBox("Feature Layer not selected! Select Layer and try again.", MsgBoxStyle.Critical, "Nothing Selected")
                             Exit Sub
                         End If
                         ' Exit For leaves only the j loop. The scan of top-level layers carries
@@ -108,7 +106,7 @@ NextjCount:
 
                     pDataset = pFeatureLayer.FeatureClass
                     If pFeatureLayer Is Nothing Then
-                        strLayName = MsgBox("Feature Layer not selected! Select Layer and try again.", MsgBoxStyle.Critical, "Nothing Selected")
+                        MsgBox("Feature Layer not selected! Select Layer and try again.", MsgBoxStyle.Critical, "Nothing Selected")
                         Exit Sub
                     End If
                     Exit For
@@ -119,7 +117,7 @@ NextiCount:
 
         ' "3" means a flux graphic and "4" a cell graphic. This picks which attribute routine runs
         ' below.
-        sMacroLay = GetSelGraphicType()
+        sGraphicType = GetSelGraphicType()
         pOLayer = GetLayerbyName(cmbBudget.Text)
         selAlternative = GetAltByLayerName(pOLayer.Name)
 
@@ -151,23 +149,23 @@ NextiCount:
         'Macro layer
         If cmbChildLayers.Text <> "" Then
 
-            If sMacroLay = "4" Then
+            If sGraphicType = "4" Then
 
                 CreateFeatureAttributes(selAlternative.Id, "macro_cell", True, cmbBudget.Text)
 
-                pLayAlt = GetLayerbyName(cmbChildLayers.Text)
+                pChildLayer = GetLayerbyName(cmbChildLayers.Text)
 
                 ' This runs after the macro cell attributes are written, so the new cells already
                 ' carry the alternative Id.
-                CreateParentCell(pLayAlt, pOLayer, selAlternative)
+                CreateParentCell(pChildLayer, pOLayer, selAlternative)
 
             End If
 
         Else
-            If sMacroLay = "3" Then 'flux layer
+            If sGraphicType = "3" Then 'flux layer
                 'Call appropriate subroutine
                 CreateFeatureAttributes(selAlternative.Id, "flux", True, cmbBudget.Text)
-            ElseIf sMacroLay = "4" Then 'Micro budget cell layer
+            ElseIf sGraphicType = "4" Then 'Micro budget cell layer
 
                 CreateFeatureAttributes(selAlternative.Id, "cell", True, cmbBudget.Text)
             End If
@@ -204,7 +202,7 @@ ErrHandler:
 
         ' A CheckState of 1 is Checked. The list is not cleared first, so each check appends every
         ' budget layer again.
-        If chRelatedMicro.CheckState = 1 Then
+        If chRelatedMicro.CheckState = CheckState.Checked Then
 
             For i = 0 To cmbBudget.Items.Count - 1
 

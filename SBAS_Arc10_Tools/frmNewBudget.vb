@@ -293,8 +293,6 @@ CreateMicroLayer_Error:
         Dim tempAltName As String
         Dim strID As String = String.Empty
 
-        Dim result As SBAS2001.Alternative
-
         If String.IsNullOrEmpty(Me.cmbAltName.Text) Then
             MsgBox("You must first select an Alternative to continue.", MsgBoxStyle.Information, "Select Alternative")
             Return Nothing
@@ -312,10 +310,8 @@ CreateMicroLayer_Error:
         Next
 
         'Apply the alternative
-        result = singletonSBAS.SBAS.SetCurrentAlternative(strID)
-        GetFormAlternative = result
+        GetFormAlternative = singletonSBAS.SBAS.SetCurrentAlternative(strID)
 
-        'bug fix BGC-818
         'Copied from graphics.vb ApplyAttributes
         If singletonSBAS.UseAttribDefaults = "CUSTOM" Then
             'setup default attribute values
@@ -370,7 +366,6 @@ ErrHandler:
 
         Dim i As Short
         Dim j As Short
-        Dim k As String
         Dim intLayerCountCell As Short
         Dim cellLayerCount As Short
         Dim intNumberAlternatives As Short
@@ -428,7 +423,7 @@ ErrHandler:
                         pUpdateLayer = Comp.Layer(i) ' This is layer that you want to change.
                         ' Children of a group layer are checked by group index and child index.
                         ' Names whose first ten characters are "Confidence" are left out.
-                        If Check_IsCellLayer(j, "True", i) = True Then
+                        If Check_IsCellLayer(j, True, i) = True Then
                             If Not Strings.Left(pUpdateLayer.Name, 10) = "Confidence" Then
                                 cellLayerCount = cellLayerCount + 1
                                 ' Load the combo box with the Cell Layer Names
@@ -456,10 +451,9 @@ ErrHandler:
         ' Set the default alternative
         cmbAltName.Text = Trim(strAlternativeName)
         ' Set the default values for the filename.txt box
-        k = singletonSBAS.DefaultPath
         ' The box shows DefaultPath, while the write target stays the defaults set above until
         ' Browse.
-        tbFileName.Text = k
+        tbFileName.Text = singletonSBAS.DefaultPath
 
 
         Exit Sub

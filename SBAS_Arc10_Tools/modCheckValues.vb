@@ -49,7 +49,7 @@ Module modCheckValues
 
         Dim pMacroFeature As IFeature = Nothing
         Dim j As Short
-        Dim iDelLayers As Short
+        Dim iLayerIndex As Short
 
         ' A flux shape that is not a curve raises a type mismatch here, which is logged and
         ' returns Nothing.
@@ -73,15 +73,14 @@ Module modCheckValues
         pMap = GetpMap()
 
         ' Entity variables
-        Dim strLayerName As String
+        Dim strCellID As String
 
         Dim strSBASAltID As String   ' this label is from the SBAS model, so we'll recored
-        Dim iSBASCell As SBAS2001.Cell
+        Dim pSBASCell As SBAS2001.Cell
 
 
         ' special ESRI type variables
         Dim nextLayer As ILayer
-        Dim pCellFClass As ILayer
         Dim pGroupLayer As IGroupLayer
         Dim pFLayer As IFeatureLayer
         Dim pCompLayer As ICompositeLayer
@@ -90,7 +89,7 @@ Module modCheckValues
         For m = 0 To pMap.LayerCount - 1 ' for each layer in the list
             ' The check functions take the layer index ByRef as Short, so the Integer loop index
             ' is copied into a Short.
-            iDelLayers = CShort(m)
+            iLayerIndex = CShort(m)
             pLayer = pMap.Layer(m)
 
             If TypeOf pLayer Is IGroupLayer Then
@@ -102,11 +101,9 @@ Module modCheckValues
                     nextLayer = pCompLayer.Layer(j)
                     ' Check_IsCellLayer overwrites the module-level pLayer, so the sublayer is
                     ' taken from nextLayer, read before the call.
-                    If Check_IsCellLayer(iDelLayers, True, j) = True Then ' check if it is a cell Layer
+                    If Check_IsCellLayer(iLayerIndex, True, j) = True Then ' check if it is a cell Layer
 
-                        pCellFClass = nextLayer
-
-                        pFLayer = pCellFClass
+                        pFLayer = nextLayer
                         pFeatTempClass = pFLayer.FeatureClass
 
                         ' Cells that intersect the flux line are only candidates; the parent-cell
@@ -117,14 +114,14 @@ Module modCheckValues
                         While Not pMacroFeature Is Nothing
                             pInsideRO = pMacroFeature.Shape
 
-                            strLayerName = CStr(pMacroFeature.Value(pFeatureCur.FindField(singletonSBAS.IDFld)))
+                            strCellID = CStr(pMacroFeature.Value(pFeatureCur.FindField(singletonSBAS.IDFld)))
                             strSBASAltID = CStr(pMacroFeature.Value(pFeatureCur.FindField(singletonSBAS.AltIDFld)))
 
                             Dim pSBASAlt As SBAS2001.Alternative
                             pSBASAlt = singletonSBAS.SBAS.GetAlternative(strSBASAltID)
 
-                            iSBASCell = If(pSBASAlt Is Nothing, Nothing, pSBASAlt.GetCell(strLayerName))
-                            If Not iSBASCell Is Nothing AndAlso iSBASCell.IsParentCell Then
+                            pSBASCell = If(pSBASAlt Is Nothing, Nothing, pSBASAlt.GetCell(strCellID))
+                            If Not pSBASCell Is Nothing AndAlso pSBASCell.IsParentCell Then
 
                                 ' A parent cell is returned only if the flux line starts or ends
                                 ' inside it; a line that merely crosses the cell is skipped even
@@ -141,13 +138,11 @@ Module modCheckValues
                 Next
             Else
 
-                If Check_IsCellLayer(iDelLayers, False, 0) = True Then ' check if it is a cell Layer
+                If Check_IsCellLayer(iLayerIndex, False, 0) = True Then ' check if it is a cell Layer
 
                     ' The layer is fetched again because Check_IsCellLayer has overwritten the
                     ' module-level pLayer.
-                    pCellFClass = pMap.Layer(iDelLayers)
-
-                    pFLayer = pCellFClass
+                    pFLayer = pMap.Layer(iLayerIndex)
                     pFeatTempClass = pFLayer.FeatureClass
 
                     pFeatureCur = SpatialQuery(pFeatTempClass, pFluxFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects, "")
@@ -156,14 +151,14 @@ Module modCheckValues
                     While Not pMacroFeature Is Nothing
                         pInsideRO = pMacroFeature.Shape
 
-                        strLayerName = CStr(pMacroFeature.Value(pFeatureCur.FindField(singletonSBAS.IDFld)))
+                        strCellID = CStr(pMacroFeature.Value(pFeatureCur.FindField(singletonSBAS.IDFld)))
                         strSBASAltID = CStr(pMacroFeature.Value(pFeatureCur.FindField(singletonSBAS.AltIDFld)))
 
                         Dim pSBASAlt As SBAS2001.Alternative
                         pSBASAlt = singletonSBAS.SBAS.GetAlternative(strSBASAltID)
 
-                        iSBASCell = If(pSBASAlt Is Nothing, Nothing, pSBASAlt.GetCell(strLayerName))
-                        If Not iSBASCell Is Nothing AndAlso iSBASCell.IsParentCell Then
+                        pSBASCell = If(pSBASAlt Is Nothing, Nothing, pSBASAlt.GetCell(strCellID))
+                        If Not pSBASCell Is Nothing AndAlso pSBASCell.IsParentCell Then
                             If (pFromPtRO.Within(pInsideRO) Or pToPtRO.Within(pInsideRO)) Then
                                 Return pMacroFeature
                             End If
@@ -234,7 +229,7 @@ ErrorHandler:
     ' ComName    : Check_IsMacroBudget
     ' Abstract   : Checks if the featureclass is a Macro Mode Shape
     ' Inputs     : pFeatClass --- IFeatureClass
-    ' Called By  : modGetLayerNames.Get_LayerSelection
+    ' Called By  : frmAddCells.cmbBudget_SelectedIndexChanged
     Function Check_IsMacroBudget(ByRef pFeatClass As IFeatureClass, ByVal CheckState As Integer) As Boolean
 
         On Error GoTo ErrorHandler
@@ -312,14 +307,14 @@ ErrorHandler:
     '             When a featureclass is returned in the Manage tab a watershed selection is made.
     ' Inputs     : pFeatClass --- IFeatureClass
     ' Outputs    : Boolean
-    ' Called By  : modSBAS_Events.UpdateOpenLayers
+    ' Called By  : modSBASEdit.EditCell
     Function Check_StandAloneShape(ByRef pFeatClass As IFeatureClass) As Boolean
         On Error GoTo ErrorHandler
 
         pFields = pFeatClass.Fields
 
 
-        'Check for ALT_ID to see if this is simple box.
+        'Check for the removal and placement fields to see if this is simple box.
         Dim J As Integer
 
         For J = 0 To pFields.FieldCount - 1
@@ -343,7 +338,7 @@ ErrorHandler:
     End Function
 
     ' ComName    : Check_IsSBASLayer
-    ' Abstract   : Checs to see if the layer is a cell
+    ' Abstract   : Checks to see if the layer is an SBAS layer
     ' Inputs     : layer ID and booleen to tell if it is a GroupLayer
     ' Outputs    : Boolean
     Function Check_IsSBASLayer(ByRef layerid As Short, ByRef bolGrouplayer As Boolean, Optional ByRef iSublayerid As Short = 0) As Boolean

@@ -89,21 +89,21 @@ L1:
         End If
 
         'Create a workspace
-        pWorkspaceFactory = CType(New ShapefileWorkspaceFactory, ShapefileWorkspaceFactory)
+        pWorkspaceFactory = New ShapefileWorkspaceFactory
         pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(strFolder, 0)
 
         'Create the Field Columns
-        pFields = CType(New Fields, IFields)
+        pFields = New Fields
         pFieldsEdit = pFields
 
         'Create a Geometry field.  Since this is the only Required Field, it will be ignored in all other Fields subs.
-        pField = CType(New Field, IField)
+        pField = New Field
         pFieldEdit = pField
         pFieldEdit.Name_2 = "Shape"
         pFieldEdit.Type_2 = esriFieldType.esriFieldTypeGeometry
 
         'Create the Geometric Definition
-        pGeomDef = CType(New GeometryDef, IGeometryDef)
+        pGeomDef = New GeometryDef
         pGeomDefEdit = pGeomDef
 
         'Get the Factory Code of the current Map Projection
@@ -120,9 +120,9 @@ L1:
         With pGeomDefEdit
             .GeometryType_2 = geomType
             If iCode = 0 Then
-                .SpatialReference_2 = CType(New UnknownCoordinateSystem, UnknownCoordinateSystem)
+                .SpatialReference_2 = New UnknownCoordinateSystem
             Else
-                pSpatialRefFact = CType(New SpatialReferenceEnvironment, SpatialReferenceEnvironment)
+                pSpatialRefFact = New SpatialReferenceEnvironment
 
                 'Test if Current Map Projection is Projected or Geographic
                 If TypeOf (pMap.SpatialReference) Is IProjectedCoordinateSystem Then
@@ -137,7 +137,6 @@ L1:
         End With
 
         pFeatureClass = Nothing
-        strFileName = strFileName
         ' CreateTempShapefile returns True only once the class is created; any exception it meets
         ' comes to the handler below, leaving pFeatureClass Nothing, so no graphics are copied and
         ' no layer is added.
@@ -193,7 +192,6 @@ L0:
         Dim i As Short
         Dim theLayer As ESRI.ArcGIS.Carto.ILayer
         Dim pTempLayerName As String
-        Dim pMap As ESRI.ArcGIS.Carto.IMap
         Dim strAltID As String, strAltLabel As String
         Dim pFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
         Dim strFullFileName As String
@@ -251,7 +249,6 @@ L0:
         ' Get the New Featurelayer from the Map
         If Not pFeatureClass Is Nothing Then
             theLayer = GetLayerbyName(strLayerName)
-            pMap = singletonSBAS.Map
             ' The new layer is found by its name; when AddShapefile2Map could not add it, nothing
             ' is tagged and the function returns False.
             If theLayer Is Nothing Then GoTo L2
@@ -275,7 +272,7 @@ L2:
         Try
             Dim pField As ESRI.ArcGIS.Geodatabase.IField
             Dim pFieldEdit As ESRI.ArcGIS.Geodatabase.IFieldEdit
-            pField = CType(New Field, IField)
+            pField = New Field
             pFieldEdit = pField
 
             'Populate Column Info for New Column
@@ -382,7 +379,6 @@ L2:
 
     Public Function CreateTempShapefile(ByVal sName As String, ByVal bHasMZ As Boolean, ByVal eGeometryType As esriGeometryType, _
                 ByVal pSpatialReference As ISpatialReference, ByRef pFeatureClass As IFeatureClass, Optional ByVal sShapeDir As String = "") As Boolean
-        Dim obj As Object
         Dim pFeatureWorkspace As IFeatureWorkspace
         Dim pFieldEdit As IFieldEdit, pFieldEditID As IFieldEdit
         Dim pFieldsEdit As IFieldsEdit
@@ -390,7 +386,6 @@ L2:
         Dim pUID As UID
         Dim pWorkspaceFactory As IWorkspaceFactory
         Dim strShapeFieldName As String
-        Dim OType As System.Type
         Try
             pUID = New UIDClass
 
@@ -451,9 +446,7 @@ L2:
             End If
 
             'Create the shape file in the given folder
-            OType = GetType(ShapefileWorkspaceFactory)
-            obj = Activator.CreateInstance(OType)
-            pWorkspaceFactory = CType(obj, IWorkspaceFactory)
+            pWorkspaceFactory = New ShapefileWorkspaceFactory
             pFeatureWorkspace = pWorkspaceFactory.OpenFromFile(sShapeDir, 0)
             pUID.Value = "esriGeoDatabase.Feature"
             ' No extension CLSID and an empty config keyword; the new class reaches the caller
@@ -463,8 +456,6 @@ L2:
             CreateTempShapefile = True
 
             'Destroy object var
-            OType = Nothing
-            obj = Nothing
             pUID = Nothing
             pFieldEditID = Nothing
             pFieldEdit = Nothing
@@ -494,9 +485,9 @@ L2:
         Return validatedName
     End Function
 
-    Public Sub AddGeometry2Shapefile(ByRef pOutFC As ESRI.ArcGIS.Geodatabase.IFeatureClass, ByRef pGeometry As ESRI.ArcGIS.Geometry.esriGeometryType, ByRef pGCS As ESRI.ArcGIS.Carto.IGraphicsContainerSelect, Optional ByVal makeZAware As Boolean = False)
+    Public Sub AddGeometry2Shapefile(ByRef pOutFC As ESRI.ArcGIS.Geodatabase.IFeatureClass, ByRef geomType As ESRI.ArcGIS.Geometry.esriGeometryType, ByRef pGCS As ESRI.ArcGIS.Carto.IGraphicsContainerSelect, Optional ByVal makeZAware As Boolean = False)
         ' pGCS used to access the selected graphic Elements on the map (layoutview)
-        ' Each selected graphic whose geometry type matches pGeometry is stored
+        ' Each selected graphic whose geometry type matches geomType is stored
         ' as a new feature in the output feature class.
 
         'Use created feature class above to add graphic to the geodatabase (local datasource file,
@@ -506,7 +497,7 @@ L2:
         Dim pElement As ESRI.ArcGIS.Carto.IElement
         Dim pEnumElm As ESRI.ArcGIS.Carto.IEnumElement
         Dim pFeatBuffer As ESRI.ArcGIS.Geodatabase.IFeatureBuffer
-        Dim pFeatCursor As ESRI.ArcGIS.Geodatabase.IFeature
+        Dim pFeature As ESRI.ArcGIS.Geodatabase.IFeature
         Dim pOutFCgeom As ESRI.ArcGIS.Geometry.IGeometry
         Dim pWSedit As ESRI.ArcGIS.Geodatabase.IWorkspaceEdit
         Dim i As Integer
@@ -551,7 +542,7 @@ L2:
                 ' Only selected graphics whose geometry type equals the requested type are stored;
                 ' selected polylines are skipped when building a polygon layer, and if none match
                 ' the shapefile stays empty.
-                If pElement.Geometry.GeometryType = pGeometry Then    ' Import Polylines or Polygons, match to graphic shape 
+                If pElement.Geometry.GeometryType = geomType Then    ' Import Polylines or Polygons, match to graphic shape 
                     If makeZAware = True Then
                         If pElement.Geometry.GeometryType = esriGeometryType.esriGeometryPolygon Then   ' Handle Polygons
                             pPtColl = pElement.Geometry
@@ -599,16 +590,16 @@ L2:
                         End If
 
                         ' Now Create a new row in the feature class, and copy the geometry from selected graphic element
-                        pFeatCursor = pOutFC.CreateFeature
-                        pFeatCursor.Shape = pOutFCgeom
-                        pFeatCursor.Store()
+                        pFeature = pOutFC.CreateFeature
+                        pFeature.Shape = pOutFCgeom
+                        pFeature.Store()
                     Else
                         ' Without makeZAware the graphic's geometry is stored unchanged.
                         pOutFCgeom = pElement.Geometry
                         ' Now Create a new row in the feature class, and copy the geometry from selected graphic element
-                        pFeatCursor = pOutFC.CreateFeature
-                        pFeatCursor.Shape = pOutFCgeom
-                        pFeatCursor.Store()
+                        pFeature = pOutFC.CreateFeature
+                        pFeature.Shape = pOutFCgeom
+                        pFeature.Store()
                     End If
 
                 End If
@@ -622,7 +613,7 @@ L2:
                 ' this call.
                 pWSedit.StopEditing(True)
             End If
-            pElement = Nothing : pFeatCursor = Nothing
+            pElement = Nothing : pFeature = Nothing
             pOutFCgeom = Nothing : pOutDS = Nothing
             pWSedit = Nothing
         Catch ex As Exception
@@ -633,18 +624,14 @@ L2:
 
     Public Sub AddShapefile2Map(ByVal sShapeFile As String, ByVal sShapeFileDir As String)
         '---- Add Shape file to current Map ----
-        Dim obj As Object
         Dim pFeatureLayer As ESRI.ArcGIS.Carto.IFeatureLayer
         Dim pFeatureWorkspace As ESRI.ArcGIS.Geodatabase.IFeatureWorkspace
         Dim pWorkspaceFactory As ESRI.ArcGIS.Geodatabase.IWorkspaceFactory
-        Dim OType As System.Type
 
         Try
-            OType = GetType(ShapefileWorkspaceFactory)
-            obj = Activator.CreateInstance(OType)
-            pWorkspaceFactory = CType(obj, IWorkspaceFactory)
+            pWorkspaceFactory = New ShapefileWorkspaceFactory
             pFeatureWorkspace = CType(pWorkspaceFactory.OpenFromFile(sShapeFileDir, 0), IFeatureWorkspace)
-            pFeatureLayer = CType(New FeatureLayer, FeatureLayer)
+            pFeatureLayer = New FeatureLayer
             ' Opens the class by name in the folder's shapefile workspace; a missing file raises
             ' and is only reported in a message box.
             pFeatureLayer.FeatureClass = pFeatureWorkspace.OpenFeatureClass(sShapeFile)
@@ -654,8 +641,6 @@ L2:
             singletonSBAS.Map.AddLayer(pFeatureLayer)
 
             'Destroy object var
-            OType = Nothing
-            obj = Nothing
             pWorkspaceFactory = Nothing
             GC.Collect()
         Catch ex As Exception
