@@ -62,7 +62,7 @@ Public Class AltNew
         Dim pGrpLayer As IGroupLayer
         Dim pcLayer As ICompositeLayer
         Dim pLayer As ILayer
-        Dim CurrENTAltName As String = vbNullString 'current alternative record name
+        Dim CurrentAltName As String = vbNullString 'current alternative record name
         Dim res As Short
 
         Dim pFeatClass As IFeatureClass
@@ -101,10 +101,10 @@ Public Class AltNew
                             If index = -1 Then
                                 index = pFeatCursor.FindField(singletonSBAS.AltNameFldPC)
                             End If
-                            CurrENTAltName = pFeature.Value(index) 'name of named Alt
+                            CurrentAltName = pFeature.Value(index) 'name of named Alt
                             res = res + 1
                             'check if current alt name is already loaded; if so go to next
-                            If Not CheckDupAlt(CurrENTAltName) Then
+                            If Not CheckDupAlt(CurrentAltName) Then
                                 'if not already loaded, load the record
                                 'if layer and record loaded successfully, res = res
                                 If LoadAltByLayer(pMap, lyrIndex, True, sublayerIndex) Then
@@ -142,10 +142,10 @@ Public Class AltNew
                             If index = -1 Then
                                 index = pFeatCursor.FindField(singletonSBAS.AltNameFldPC)
                             End If
-                            CurrENTAltName = pFeature.Value(index) 'name of named Alt
+                            CurrentAltName = pFeature.Value(index) 'name of named Alt
                             res = res + 1 'SBAS FILE IS LOADED so set result = 1
                             'check if current alt name is already loaded; if so go to next
-                            If Not CheckDupAlt(CurrENTAltName) Then
+                            If Not CheckDupAlt(CurrentAltName) Then
                                 'if not already loaded, load the record
                                 'if layer and record loaded successfully, keep res = res
                                 If LoadAltByLayer(pMap, lyrIndex, False, 0) Then

@@ -20,8 +20,8 @@ Friend Class frmAltCopy
 		Dim lyrCount As Short
 		Dim pCompositeLayer As ICompositeLayer
 		Dim pMxDocument As IMxDocument
-        Dim newDS As IDataset
-        Dim newDSName As IDatasetName
+        Dim srcDS As IDataset
+        Dim srcDSName As IDatasetName
 		Dim pFeatureClass As IFeatureClass
 		Dim pFeatureCursor As IFeatureCursor
 		Dim pFeatureLayer As IFeatureLayer
@@ -29,7 +29,7 @@ Friend Class frmAltCopy
 		Dim pGroupLayer As IGroupLayer
 		Dim pLayer As ILayer = Nothing
 		Dim pMap As ESRI.ArcGIS.Carto.IMap
-		Dim pCellLayer As ILayer
+		Dim pChildLayer As ILayer
 		Dim AltName, strAltID, strAltName, copiedShape, CellID, strFeatName, Copyloc As String
 		Dim pAlternative As SBAS2001.Alternative = Nothing
 		CellID = String.Empty
@@ -60,9 +60,9 @@ Friend Class frmAltCopy
 						pGroupLayer = pMap.Layer(lyrIdx)
 						pCompositeLayer = pGroupLayer
 						For idx = 0 To (pCompositeLayer.Count - 1)
-							pCellLayer = pCompositeLayer.Layer(idx)
-							If (pCellLayer.Name = tbCellLayer.Text) Or (pCellLayer.Name = tbFluxLayer.Text) Then
-								pLayer = pCellLayer
+							pChildLayer = pCompositeLayer.Layer(idx)
+							If (pChildLayer.Name = tbCellLayer.Text) Or (pChildLayer.Name = tbFluxLayer.Text) Then
+								pLayer = pChildLayer
 								Exit For
 							End If
 						Next
@@ -81,14 +81,14 @@ Friend Class frmAltCopy
 							AltName = Strings.Left(AltName, Len(AltName) - 1)
 						End If
 						pFeatureClass = pFeatureLayer.FeatureClass
-						newDS = pFeatureClass
+						srcDS = pFeatureClass
 						' The copy goes into the same workspace folder, e.g. dataset "cells"
 						' becomes "cells_copy.shp".
-						copiedShape = newDS.Name & "_copy.shp"
-						newDSName = newDS.FullName
-						Copyloc = newDS.Workspace.PathName
+						copiedShape = srcDS.Name & "_copy.shp"
+						srcDSName = srcDS.FullName
+						Copyloc = srcDS.Workspace.PathName
 						'Export the features of the selected layer to a new shapefile
-						ExportFeatures(newDSName, Copyloc, copiedShape)
+						ExportFeatures(srcDSName, Copyloc, copiedShape)
 						'This function adds the new instance of the layer to the map.
 						modAddShape2Map.AddShape2Map(Copyloc, copiedShape)
 						CopyCount = CopyCount + 1
@@ -160,7 +160,7 @@ Friend Class frmAltCopy
         Dim fldID As Short
 		Dim pCursor As IFeatureCursor
         Dim idx, layerIdx, SBASCount As Short 'The variables layerIdx and idx are used to view all layers. SBASCount counts the SBAS layers found
-		Dim acceptValue As Boolean
+		Dim bolGrouplayer As Boolean
 		Dim pCompositeLayer As ICompositeLayer
 		Dim pLayer As ILayer = Nothing
 		Dim pFeatureLayer As IFeatureLayer
@@ -170,7 +170,7 @@ Friend Class frmAltCopy
 		Dim strLayerName As String
 		Dim pMap As ESRI.ArcGIS.Carto.IMap
 		
-		Dim tableName As String = ""
+		Dim strLayerType As String = ""
 		
 		' With no alternative chosen, the Copy button stays disabled.
 		If cmbAlts.Text = "" Then Exit Sub 'If the cmbAlts box is empty, then exit the subroutine.
@@ -183,12 +183,12 @@ Friend Class frmAltCopy
 				pCompositeLayer = pGrpLayer 'Convert the group layer into a composite layer
 				For idx = 0 To (pCompositeLayer.Count - 1)
 					pChildLayer = pCompositeLayer.Layer((idx))
-                    acceptValue = True
-                    If modCheckValues.Check_IsSBASLayer(layerIdx, acceptValue, idx) And InStr(pMap.Layer(layerIdx).Name, "Macro") = 0 Then 'Check if the layer is an SBAS Layer
+                    bolGrouplayer = True
+                    If modCheckValues.Check_IsSBASLayer(layerIdx, bolGrouplayer, idx) And InStr(pMap.Layer(layerIdx).Name, "Macro") = 0 Then 'Check if the layer is an SBAS Layer
 							
 						pLayer = pChildLayer
-                        acceptValue = True
-                        tableName = GetSBASLayerType(layerIdx, acceptValue, idx)
+                        bolGrouplayer = True
+                        strLayerType = GetSBASLayerType(layerIdx, bolGrouplayer, idx)
                         If pLayer Is Nothing = False Then ' Do not generate alternative name string if the layer has not been created yet.
                             strLayerName = pLayer.Name
                             pFeatureLayer = pLayer
@@ -200,9 +200,9 @@ Friend Class frmAltCopy
                             ' empty layer makes NextFeature return Nothing and this raises an
                             ' error.
                             If pFeature.Value(fldID) = cmbAlts.Text Then
-                                If tableName = "cell" Then
+                                If strLayerType = "cell" Then
                                     tbCellLayer.Text = strLayerName
-                                ElseIf tableName = "flux" Then
+                                ElseIf strLayerType = "flux" Then
                                     tbFluxLayer.Text = strLayerName
                                 End If
                             End If
@@ -212,11 +212,11 @@ Friend Class frmAltCopy
                     End If
                 Next 'Check next layer within the group layer if applicable.
             Else
-                acceptValue = False
-                If modCheckValues.Check_IsSBASLayer(layerIdx, acceptValue, 0) And InStr(pMap.Layer(layerIdx).Name, "Macro") = 0 Then
+                bolGrouplayer = False
+                If modCheckValues.Check_IsSBASLayer(layerIdx, bolGrouplayer, 0) And InStr(pMap.Layer(layerIdx).Name, "Macro") = 0 Then
                     pLayer = pMap.Layer(layerIdx)
-                    acceptValue = False
-                    tableName = GetSBASLayerType(layerIdx, acceptValue, idx)
+                    bolGrouplayer = False
+                    strLayerType = GetSBASLayerType(layerIdx, bolGrouplayer, idx)
                 End If
             End If
             If pLayer Is Nothing = False Then ' Do not generate alternative name string if the layer has not been created yet.
@@ -227,9 +227,9 @@ Friend Class frmAltCopy
 
                 fldID = pCursor.FindField(singletonSBAS.AltNameFld)
                 If pFeature.Value(fldID) = cmbAlts.Text Then
-                    If tableName = "cell" Then
+                    If strLayerType = "cell" Then
                         tbCellLayer.Text = strLayerName
-                    ElseIf tableName = "flux" Then
+                    ElseIf strLayerType = "flux" Then
                         tbFluxLayer.Text = strLayerName
                     End If
                 End If

@@ -16,7 +16,6 @@ Friend Class frmAltLoad
 
         Dim i As Short
         Dim sID As String
-        Dim sName As String
         Dim path As String
         Dim MyAlt As SBAS2001.Alternative
 
@@ -28,8 +27,8 @@ Friend Class frmAltLoad
 
         sID = ReadfromSBDFile(tbFile.Text)
 
-        'Load data for all previously loaded alternatives that appeared in Table of Contents
-        sName = CStr(singletonSBAS.SBAS.LoadData(tbFile.Text))
+        'Load the alternative from the chosen .sbd file
+        singletonSBAS.SBAS.LoadData(tbFile.Text)
 
         MyAlt = singletonSBAS.SBAS.GetAlternative(sID)
         ' Keeps the label from before the suffixes for the message shown to the user.

@@ -49,7 +49,7 @@ Friend Class frmAltRecreate
         Dim pNewAlt As Alternative = Nothing
         Dim strCellID As String = String.Empty
         Dim strTmpCellName As String
-        Dim blnIgnoreCandidateSites As Boolean
+        Dim blnAltCreated As Boolean
 
         'Check for input
         If strFormLayerName = "" Then
@@ -87,8 +87,8 @@ Friend Class frmAltRecreate
 
         'Do Recreate
         If strNewAlt <> "" Then
-            ' blnIgnoreCandidateSites is never assigned here, so this always passes False.
-            If optAltExisting.Checked = True Then strAltID = GetIDofAlt(strNewAlt) Else strAltID = singletonSBAS.SBAS.CreateAlternative(strNewAlt, blnIgnoreCandidateSites)
+            ' blnAltCreated is never assigned here, so this always passes False.
+            If optAltExisting.Checked = True Then strAltID = GetIDofAlt(strNewAlt) Else strAltID = singletonSBAS.SBAS.CreateAlternative(strNewAlt, blnAltCreated)
             pNewAlt = singletonSBAS.SBAS.SetCurrentAlternative(strAltID)
             LoadAltArray(strAltID, strNewAlt)
             pFeatClass = pFtrLayer.FeatureClass
@@ -101,7 +101,7 @@ Friend Class frmAltRecreate
             ' features.
             Do Until pFeature Is Nothing
                 'First check for fields
-                Dim intResidFld, intConfFld, intSBASFld, intAltNameFld, intAltIDFld, intNameFld, intRValsFld As Short
+                Dim intResidFld, intConfFld, intSBASFld, intAltNameFld, intAltIDFld, intNameFld, intQValFld As Short
                 intResidFld = GetFieldID(singletonSBAS.ResidualFld, pCursor)
                 If intResidFld = 0 Then
                     singletonSBAS.ResidualFld = "Residual"
@@ -130,8 +130,8 @@ Friend Class frmAltRecreate
                                         If intNameFld = 0 Then
                                             singletonSBAS.IDFld = "Id"
                                         Else
-                                            intRValsFld = GetFieldID(singletonSBAS.QValFld, pCursor)
-                                            If intRValsFld = 0 Then
+                                            intQValFld = GetFieldID(singletonSBAS.QValFld, pCursor)
+                                            If intQValFld = 0 Then
                                                 singletonSBAS.QValFld = "QVal"
                                             End If
                                         End If
@@ -148,18 +148,17 @@ Friend Class frmAltRecreate
                 pFeature(GetFieldID(singletonSBAS.AltNameFld, pCursor)) = strNewAlt
                 pFeature(GetFieldID(singletonSBAS.AltIDFld, pCursor)) = strAltID
                 strTmpCellName = pFeature(GetFieldID(singletonSBAS.NameFld, pCursor)) & ""
-                ' GeometryType 4 is a polygon and 3 is a polyline in ArcObjects, so polygons
-                ' become cells and polylines become fluxes. Features of any other type get
+                ' Polygons become cells and polylines become fluxes. Features of any other type get
                 ' neither.
-                If CStr(pFeature.Shape.GeometryType) = "4" Then
+                If pFeature.Shape.GeometryType = esriGeometryType.esriGeometryPolygon Then
                     ' Polygon features also get their residual and confidence reset before the
                     ' cell is created.
                     pFeature(GetFieldID(singletonSBAS.ResidualFld, pCursor)) = 0
                     pFeature(GetFieldID(singletonSBAS.ConfidenceFld, pCursor)) = ""
                     strCellID = pNewAlt.CreateCell(strTmpCellName, True)
-                    DirectCast(pNewAlt.GetCell(strCellID), SBAS2001.Cell).AddPlacement()
-                    DirectCast(pNewAlt.GetCell(strCellID), SBAS2001.Cell).AddRemoval()
-                ElseIf CStr(pFeature.Shape.GeometryType) = "3" Then
+                    pNewAlt.GetCell(strCellID).AddPlacement()
+                    pNewAlt.GetCell(strCellID).AddRemoval()
+                ElseIf pFeature.Shape.GeometryType = esriGeometryType.esriGeometryPolyline Then
                     pFeature(GetFieldID(singletonSBAS.QValFld, pCursor)) = 0
                     strCellID = pNewAlt.CreateFlux(strTmpCellName, True)
                 End If
@@ -199,7 +198,7 @@ ErrHandler:
         Dim i, UBnd As Integer
         Dim strName As String
 
-        'Get registry settings
+        'Reset field names to their defaults
         singletonSBAS.InitDefaultFeatureClassAttributes()
 
         'Create form caption bar

@@ -19,16 +19,16 @@ Friend Class frmAltSave
     End Sub
 
     Private Sub cmbAlt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbAlt.SelectedIndexChanged
-        Dim NewAlternative As String, strFilePathName As String
-        Dim lyerID As Short
+        Dim strAltID As String, strFilePathName As String
+        Dim layerID As Short
 
-        'Get the sbas alt set to be current.  Store its id in NewAlternative.
+        'Get the sbas alt set to be current.  Store its id in strAltID.
         Me.theAlternative = Me.singletonSBAS.SBAS.SetCurrentAlternative(GetIDofAlt((Me.cmbAlt.Text)))
 
-        NewAlternative = theAlternative.Id
+        strAltID = theAlternative.Id
 
-        lyerID = GetLayerIDbyAltID(NewAlternative)
-        strFilePathName = SBASFileFromLayer(lyerID)
+        layerID = GetLayerIDbyAltID(strAltID)
+        strFilePathName = SBASFileFromLayer(layerID)
 
         ' When SBASFileFromLayer returns "empty", the path field keeps its current value.
         If (strFilePathName <> "empty") Then

@@ -98,7 +98,7 @@ ErrorHandler:
         Dim AltArray2() As String
         Dim AltArray3() As String
         Dim strAltText As String
-        Dim sFilePath As String
+        Dim strIDLabel As String
         Dim strAltLabel As String
 
         FileOpen(1, strFilePath, OpenMode.Input)
@@ -108,8 +108,8 @@ ErrorHandler:
         ' the first "&" is "y{ABC}Label", the text after its "{" is "ABC}Label", the label is
         ' "Label", and the function returns "{ABC}".
         AltArray = Split(strAltText, "&")
-        sFilePath = AltArray(1)
-        AltArray2 = Split(sFilePath, "{")
+        strIDLabel = AltArray(1)
+        AltArray2 = Split(strIDLabel, "{")
         ReadfromSBDFile = AltArray2(1)
         AltArray3 = Split(ReadfromSBDFile, "}")
         strAltLabel = Trim(AltArray3(1))
@@ -143,8 +143,8 @@ ErrorHandler:
 
         Dim iCount As Short
         Dim iCount2 As Short
-        Dim iSplitcount As Object
-        Dim strAltName As String
+        Dim strPathParts As Object
+        Dim strFileAltID As String
         Dim strFilePath As String
 
         Dim strSplit As Object
@@ -168,22 +168,22 @@ ErrorHandler:
         iCount2 = 0
 
 
-        iSplitcount = Split(strFilePath, "\")
+        strPathParts = Split(strFilePath, "\")
 
-        For iCount = 1 To UBound(iSplitcount)
+        For iCount = 1 To UBound(strPathParts)
             iCount2 = iCount2 + 1
         Next iCount
 
-        ' After the loop iCount2 equals UBound(iSplitcount), so this is the last path segment. For
+        ' After the loop iCount2 equals UBound(strPathParts), so this is the last path segment. For
         ' example, "C:\A\B.sbd" gives "B.sbd".
-        strFilePath2 = iSplitcount(iCount2)
+        strFilePath2 = strPathParts(iCount2)
 
 
         'Load alternative name
         If ReadfromSBDFile(strFilePath) = "" Then
             Exit Function
         Else
-            strAltName = Trim(ReadfromSBDFile(strFilePath))
+            strFileAltID = Trim(ReadfromSBDFile(strFilePath))
 
         End If
 
@@ -192,10 +192,10 @@ ErrorHandler:
 
         'create the alternative
         If bAltStatus = True Then
-            ' The braced value read from the file is passed here, where other callers pass an
-            ' alternative ID. LoadAltinSession stays Nothing when LoadData fails, and reading its
+            ' The file's first line names the braced ID of the alternative LoadData loaded.
+            ' LoadAltinSession stays Nothing when LoadData fails, and reading its
             ' Label below then goes to the error handler.
-            LoadAltinSession = singletonSBAS.SBAS.SetCurrentAlternative(strAltName)
+            LoadAltinSession = singletonSBAS.SBAS.SetCurrentAlternative(strFileAltID)
         End If
 
         strAltAddID = 1
@@ -221,7 +221,7 @@ CheckConflict:
 ErrorHandler:
         If Err.Number = 55 Then
             FileClose(1)
-            strAltName = Trim(ReadfromSBDFile(strFilePath))
+            strFileAltID = Trim(ReadfromSBDFile(strFilePath))
             Resume Next
         End If
         WriteErrorMsg(Err.Number, Err.Description, "LoadAltisSession")
@@ -518,7 +518,7 @@ ErrorHandler:
         Dim pSubLayer_SF As ILayer
         Dim pTable As ITable
         Dim strID As String
-        Dim strAlt As SBAS2001.Alternative
+        Dim pAlt As SBAS2001.Alternative
 
 
         pRot = New AppROT
@@ -554,12 +554,12 @@ ErrorHandler:
                         pSubCursor = pTable.Search(pSpatialFilter, False)
                         If Not pSubCursor Is Nothing Then
                             pRow = pSubCursor.NextRow
-                            Dim intFieldName As Short
-                            intFieldName = pTable.FindField(singletonSBAS.AltIDFld)
+                            Dim iFieldLoc As Short
+                            iFieldLoc = pTable.FindField(singletonSBAS.AltIDFld)
                             ' Only the first matching row is read. Later matching layers overwrite
-                            ' strAlt, so the last one found in layer order is returned.
-                            strID = pRow.Value(intFieldName)
-                            strAlt = singletonSBAS.SBAS.GetAlternative(strID)
+                            ' pAlt, so the last one found in layer order is returned.
+                            strID = pRow.Value(iFieldLoc)
+                            pAlt = singletonSBAS.SBAS.GetAlternative(strID)
                         End If
                     End If
                 Next
@@ -573,10 +573,10 @@ ErrorHandler:
                     pSubCursor = pTable.Search(pSpatialFilter, False)
                     If Not pSubCursor Is Nothing Then
                         pRow = pSubCursor.NextRow
-                        Dim intFieldName As Short
-                        intFieldName = pTable.FindField(singletonSBAS.AltIDFld)
-                        strID = pRow.Value(intFieldName)
-                        strAlt = singletonSBAS.SBAS.GetAlternative(strID)
+                        Dim iFieldLoc As Short
+                        iFieldLoc = pTable.FindField(singletonSBAS.AltIDFld)
+                        strID = pRow.Value(iFieldLoc)
+                        pAlt = singletonSBAS.SBAS.GetAlternative(strID)
                     End If
                 End If
 
@@ -585,7 +585,7 @@ ErrorHandler:
         pSubCursor.Flush()
         pSubCursor = Nothing
 
-        GetAltbyCellID = strAlt
+        GetAltbyCellID = pAlt
 
         Exit Function
 
@@ -601,7 +601,7 @@ ErrorHandler:
     End Function
 
     'apply alternative to layer
-    Function ApplyAlttoLayers_TBD(ByRef theAlternative As SBAS2001.Alternative, ByRef selLayers As String) As Boolean
+    Function ApplyAlttoLayers(ByRef theAlternative As SBAS2001.Alternative, ByRef selLayers As String) As Boolean
 
         'run through the layers that are selected and make sure they are appropriate
         On Error GoTo ErrorHandler
@@ -616,7 +616,7 @@ ErrorHandler:
         Dim dQVal As Double
         Dim dResid As Double
         Dim iLayer As Short
-        Dim iSubLayerID As Short
+        Dim iMapLayer As Short
         Dim pActiveView As IActiveView
         Dim pApp As IApplication = Nothing
         Dim pCell As SBAS2001.Cell
@@ -660,15 +660,15 @@ ErrorHandler:
             'capture this to the layer name array
             strLayerName = strLayerNames(iLayer)
 
-            For iSubLayerID = 0 To pMap.LayerCount - 1
-                If pMap.Layer(iSubLayerID).Name = strLayerName Then
-                    pLayer = pMap.Layer(iSubLayerID)
+            For iMapLayer = 0 To pMap.LayerCount - 1
+                If pMap.Layer(iMapLayer).Name = strLayerName Then
+                    pLayer = pMap.Layer(iMapLayer)
                     pFeatLayer = pLayer
                     pFeatClass = pFeatLayer.FeatureClass
                     pFCursor = pFeatClass.Search(Nothing, False)
                     pFeat = pFCursor.NextFeature()
 
-                    'determine which field the Alternative ID, name, and flux value are in
+                    'determine which field the Alternative ID, name, and SBAS file are in
                     iFieldLoc = pFCursor.FindField(singletonSBAS.AltIDFld)
                     iFieldLoc2 = pFCursor.FindField(singletonSBAS.AltNameFld)
 
@@ -724,7 +724,7 @@ ErrorHandler:
                 End If
 
 
-            Next iSubLayerID
+            Next iMapLayer
 
         Next iLayer
 
@@ -732,14 +732,14 @@ ErrorHandler:
         pActiveView.Refresh()
 
         ' True is returned only when every layer was processed without reaching the error handler.
-        ApplyAlttoLayers_TBD = True
+        ApplyAlttoLayers = True
 
 
         Exit Function
 
 ErrorHandler:
         WriteErrorMsg(Err.Number, Err.Description, "ApplyAlttoLayers")
-        ApplyAlttoLayers_TBD = False
+        ApplyAlttoLayers = False
         Exit Function
 
     End Function
@@ -884,7 +884,7 @@ ErrorHandler:
         Dim iSBASLayer As Short
         Dim i As Short
         Dim pGroupLayerCheck As IGroupLayer
-        Dim pLayerCount As ICompositeLayer
+        Dim pCompLayer As ICompositeLayer
         Dim pLayer_SF As ILayer
         Dim pFeatLayer As IFeatureLayer
         Dim pFCursor As IFeatureCursor
@@ -901,12 +901,12 @@ ErrorHandler:
             If TypeOf pMap.Layer(iLayerNum) Is IGroupLayer Then
 
                 pGroupLayerCheck = pMap.Layer(iLayerNum)
-                pLayerCount = pGroupLayerCheck
+                pCompLayer = pGroupLayerCheck
 
                 'run through all sub layers of the group layer
-                For iSubLayers = 0 To pLayerCount.Count - 1
+                For iSubLayers = 0 To pCompLayer.Count - 1
 
-                    pLayer_SF = pLayerCount.Layer(iSubLayers)
+                    pLayer_SF = pCompLayer.Layer(iSubLayers)
 
                     'check if layer is part of SBAS
                     If Check_IsSBASLayer(iLayerNum, True, iSubLayers) = True Then
@@ -919,7 +919,7 @@ ErrorHandler:
                             End If
                         Else
                             'if the alternative name has already been processed, then pass on this layer and move on
-                            pLayer_SF = pLayerCount.Layer(iSubLayers)
+                            pLayer_SF = pCompLayer.Layer(iSubLayers)
                             pFeatLayer = pLayer_SF
                             pFClass = pFeatLayer.FeatureClass
                             pFCursor = pFClass.Search(Nothing, False)
@@ -1041,7 +1041,7 @@ ErrorHandler:
         Dim pFeat As IFeature
         Dim strFeatname As String
         Dim strSBASComment As String
-        Dim pFeatLayerCheck As ICompositeLayer
+        Dim pCompLayer As ICompositeLayer
         Dim pSubLayer As ILayer
         Dim iRecNum As Short
 
@@ -1055,8 +1055,8 @@ ErrorHandler:
         pLayer_SF = pMap.Layer(i)
 
         If bolGrouplayer = True Then
-            pFeatLayerCheck = pLayer_SF
-            pSubLayer = pFeatLayerCheck.Layer(iSublayerid)
+            pCompLayer = pLayer_SF
+            pSubLayer = pCompLayer.Layer(iSublayerid)
             pLayer_SF = pSubLayer
         End If
         pFeatLayer = pLayer_SF

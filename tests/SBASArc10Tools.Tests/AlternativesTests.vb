@@ -230,7 +230,7 @@ Public Class AlternativesTests
         Click(Of AltNew)(Dialogs.Type("ALTB"))
         Dim altB = Singleton.SBAS.GetAlternative(modAlternatives.GetIDofAlt("ALTB"))
         Dialogs.Seen.Clear()
-        Assert.True(modAlternatives.ApplyAlttoLayers_TBD(altB, "CELLS (Littoral Cell)"))
+        Assert.True(modAlternatives.ApplyAlttoLayers(altB, "CELLS (Littoral Cell)"))
         Assert.All(Rows(folder, "CELLS"), Sub(r) Assert.Equal({altB.Id, "ALTB", CStr(r.Attributes("NAME")).Trim()}, {r.Attributes("ALT_ID"), r.Attributes("ALT_NAME"), altB.GetCell(CStr(r.Attributes("ID"))).Label}))
 
         Dim cells = DirectCast(Host.Map.Layer(1), IFeatureLayer).FeatureClass
