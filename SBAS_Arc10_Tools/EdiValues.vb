@@ -23,9 +23,9 @@ Public Class EdiValues
         Call EditCell()
     End Sub
 
-    Sub GG()
+    Sub DebugPrintSelection()
         Dim pMxDoc As IMxDocument
-        Dim pArray As IEnumLayer
+        Dim pEnumLayer As IEnumLayer
         Dim pL As ILayer
         Dim pFeature As IFeature
         Dim pFC As IFeatureClass
@@ -38,9 +38,9 @@ Public Class EdiValues
 
         pID.Value = "{E156D7E5-22AF-11D3-9F99-00C04F6BC78E}"
         Try
-            pArray = singletonSBAS.Map.Layers(pID, True)
-            pArray.Reset()
-            pL = pArray.Next
+            pEnumLayer = singletonSBAS.Map.Layers(pID, True)
+            pEnumLayer.Reset()
+            pL = pEnumLayer.Next
             Do Until pL Is Nothing
                 If InStr(pL.Name, "Cell") <> Nothing Then
                     Debug.Print(pL.Name)
@@ -54,7 +54,7 @@ Public Class EdiValues
                     Debug.Print(pFeature.OID)
                     pFeature = pCur.NextFeature
                 Loop
-                pL = pArray.Next
+                pL = pEnumLayer.Next
             Loop
         Catch ex As Exception
             MsgBox("Err: " & ex.Message, vbCritical, "Edit Values")

@@ -76,7 +76,7 @@ Public Class RemoveCells
         Dim fIndex As Short
         Dim ai As Short
         lname = pLayer.Name
-        Dim isSBAS As Boolean
+        Dim bolGroupLayer As Boolean
         Dim index As Short
         ' Top-level layers are matched by name, so if several share the name, the last match
         ' becomes pLayer. For a group layer every sublayer is checked, and any failed check ends
@@ -89,16 +89,16 @@ Public Class RemoveCells
                     pCompLayer = pGrpLayer
                     For fIndex = 0 To pCompLayer.Count - 1
                         pILayer = pCompLayer.Layer(fIndex)
-                        isSBAS = True
-                        If Not Check_IsSBASLayer(ai, isSBAS, fIndex) Then
+                        bolGroupLayer = True
+                        If Not Check_IsSBASLayer(ai, bolGroupLayer, fIndex) Then
                             Return
                         End If
 
                     Next
                 Else
-                    isSBAS = False
+                    bolGroupLayer = False
                     index = 0
-                    If Not Check_IsSBASLayer(ai, isSBAS, index) Then
+                    If Not Check_IsSBASLayer(ai, bolGroupLayer, index) Then
                         Return
                     End If
                 End If

@@ -56,7 +56,7 @@ Friend Class frmRemoveMacro
     Private Sub btnRemove_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnRemove.Click
         ' Cells already removed before an error stay removed, because the handler only shows a
         ' message.
-        On Error GoTo err_Renamed
+        On Error GoTo ErrHandler
 
         Dim msg As String
         Dim intLayer As Short
@@ -106,13 +106,13 @@ Friend Class frmRemoveMacro
                     pLayer2 = pLayer1.Layer(intLayer)
                     If pLayer2.Name = strLayer1 Then
                         pLayer = pLayer2
-                    End If 'pmap.Layer(intCount .. 
+                    End If 'pLayer2.Name
                 Next intLayer
             Else
                 If pMap.Layer(intCount).Name = strLayer1 Then
                     pLayer = pMap.Layer(intCount)
                 End If
-            End If 'pLayer.GetType 
+            End If 'TypeOf pMap.Layer(intCount)
 
             If Not pLayer Is Nothing Then
                 pFeatLayer = pLayer
@@ -151,7 +151,7 @@ Friend Class frmRemoveMacro
         AutoSaveAlternative(theAlternative.Id)
 
         Exit Sub
-        err_Renamed:
+        ErrHandler:
         MsgBox("ErrRemove: " & Err.Number & " " & Err.Description)
 
     End Sub

@@ -92,38 +92,37 @@ Module modAttTable
         bolFlxLayerFound = False
         lngFlxCnt = 0
 
-        Dim g As Integer = 0
 
         Dim strFluxID As String
         Dim pAlt As Alternative
         Dim pFlux As Flux
         Dim dblQval As Double
-        Dim lngFeatCnt As Integer
+        Dim lngLayerIdx As Integer
 
 
         ' Scans top-level layers in TOC order. For group layers it also scans each child.
-        For lngFeatCnt = g To pMap.LayerCount - 1
+        For lngLayerIdx = 0 To pMap.LayerCount - 1
 
             ' The scan ends after the first flux layer whose first feature carries strAltID.
             If bolFlxLayerFound = True Then Exit For
             pLayer = Nothing
 
-            If TypeOf pMap.Layer(lngFeatCnt) Is IGroupLayer Then
-                pGroupLayer = CType(pMap.Layer(lngFeatCnt), IGroupLayer)
+            If TypeOf pMap.Layer(lngLayerIdx) Is IGroupLayer Then
+                pGroupLayer = CType(pMap.Layer(lngLayerIdx), IGroupLayer)
                 layerCollection = CType(pGroupLayer, ICompositeLayer)
                 For k = 0 To layerCollection.Count - 1
                     layer = layerCollection.Layer(k)
                     ' Check_IsFluxLayer receives the map index and child index, not the layer
                     ' object.
-                    If Check_IsFluxLayer(lngFeatCnt, True, k) Then
+                    If Check_IsFluxLayer(lngLayerIdx, True, k) Then
                         pLayer = layer
                     End If
                 Next
 
             Else
 
-                If Check_IsFluxLayer(lngFeatCnt, False, 0) Then
-                    pLayer = pMap.Layer(lngFeatCnt)
+                If Check_IsFluxLayer(lngLayerIdx, False, 0) Then
+                    pLayer = pMap.Layer(lngLayerIdx)
                 End If
 
             End If
@@ -134,7 +133,7 @@ Module modAttTable
                 pFeatClass = pFeatLayer.FeatureClass
                 pFeatureCur = pFeatClass.Search(Nothing, False)
                 pFeature = pFeatureCur.NextFeature()
-                'Get the Alternative ID for the "cell" layer.
+                'Get the Alternative ID for the "flux" layer.
 
                 fldIdxAlt = CShort(pFeatureCur.FindField(singletonSBAS.AltIDFld))
                 If pFeature Is Nothing Or fldIdxAlt < 1 Then 'make sure layer has records
@@ -231,12 +230,10 @@ LocalError:
 
         Dim fldidxAltID, fldidxAltName As Short
         Dim pQFilter As IQueryFilter
-        Dim pWC As String
 
         pQFilter = New QueryFilter
         ' Builds e.g. ALT_ID='new' when AltIDFld is ALT_ID.
-        pWC = singletonSBAS.AltIDFld & "='" & "new" & "'"
-        pQFilter.WhereClause = pWC
+        pQFilter.WhereClause = singletonSBAS.AltIDFld & "='" & "new" & "'"
         pCursor = pTable.Search(pQFilter, False)
         pRow = pCursor.NextRow()
         fldidxAltID = pTable.FindField(singletonSBAS.AltIDFld)
@@ -273,14 +270,13 @@ LocalError:
 
         On Error GoTo LocalError
 
-        Dim fldidxFluxID, fldidxFluxName, lngFlxCnt As Short
+        Dim fldidxFluxID, fldidxFluxName, intApp As Short
         pAppROT = New AppROT
-        Dim g As Integer = 0
         ' If no entry is an IMxApplication, pApp keeps whatever value an earlier call left.
-        For lngFlxCnt = g To pAppROT.Count - 1
+        For intApp = 0 To pAppROT.Count - 1
 
-            If TypeOf pAppROT.Item(lngFlxCnt) Is IMxApplication Then
-                pApp = pAppROT.Item(lngFlxCnt)
+            If TypeOf pAppROT.Item(intApp) Is IMxApplication Then
+                pApp = pAppROT.Item(intApp)
 
                 Exit For
 
@@ -449,8 +445,8 @@ LocalError:
                         strID = pAlt.CreateCell(strNameID, True)
                         ' Only "cell" gets a placement and a removal. "macro_cell" gets the bare
                         ' cell.
-                        CType(pAlt.GetCell(strID), Cell).AddPlacement()
-                        CType(pAlt.GetCell(strID), Cell).AddRemoval()
+                        pAlt.GetCell(strID).AddPlacement()
+                        pAlt.GetCell(strID).AddRemoval()
                     ElseIf strType = "macro_cell" Then
                         strID = pAlt.CreateCell(strNameID, True)
                     End If
@@ -514,13 +510,13 @@ LocalError:
         Dim pGroupLayer As IGroupLayer
         Dim layer As ILayer
         Dim strClause As String
-        Dim lngFeatCnt As Integer
+        Dim lngLayerIdx As Integer
         ' Never changed below, so the branches depend only on whether the layer is a group.
         bolSBASLayer = True
 
-        For lngFeatCnt = 0 To pMap.LayerCount - 1
+        For lngLayerIdx = 0 To pMap.LayerCount - 1
 
-            pLayer = pMap.Layer(lngFeatCnt)
+            pLayer = pMap.Layer(lngLayerIdx)
             pFeatLayer = Nothing
 
             If TypeOf pLayer Is IGroupLayer And bolSBASLayer Then
@@ -532,7 +528,7 @@ LocalError:
 
                     layer = layerCollection.Layer(i)
 
-                    If Check_IsSBASLayer(lngFeatCnt, True, i) Then
+                    If Check_IsSBASLayer(lngLayerIdx, True, i) Then
                         pLayer = layer
                         pFeatLayer = pLayer
                     End If
@@ -574,7 +570,7 @@ LocalError:
                 Next
             ElseIf bolSBASLayer = True Then
 
-                If Check_IsSBASLayer(lngFeatCnt, False, 0) Then
+                If Check_IsSBASLayer(lngLayerIdx, False, 0) Then
                     pFeatLayer = pLayer
                 End If
 

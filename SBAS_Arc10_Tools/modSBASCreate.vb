@@ -114,8 +114,7 @@ error_handler:
         ' unprocessed.
         If Err.Number = 91 Then
         Else
-            Dim theErr As String = Err.Number
-            ErrorHandling.WriteErrorMsg(theErr, Err.Description, "CreateParentCell")
+            ErrorHandling.WriteErrorMsg(Err.Number, Err.Description, "CreateParentCell")
         End If
 
     End Sub

@@ -86,7 +86,7 @@ Module modSBASEdit
         Dim k As Short
         Dim pFeatCur As ESRI.ArcGIS.Geodatabase.IFeatureCursor
         Dim pNewFC As ESRI.ArcGIS.Geodatabase.IFeatureClass
-        Dim pCFeatuteCur As ESRI.ArcGIS.Geodatabase.IFeatureCursor
+        Dim pCFeatureCur As ESRI.ArcGIS.Geodatabase.IFeatureCursor
         Dim pNewFeatureLayer As ESRI.ArcGIS.Carto.IFeatureLayer
         Dim pNewFeature As ESRI.ArcGIS.Geodatabase.IFeature
 
@@ -214,35 +214,35 @@ Module modSBASEdit
                                     If Check_IsFluxLayer(i, True, j) Then
                                         pNewFeatureLayer = theSBASLayer
                                         pNewFC = pNewFeatureLayer.FeatureClass
-                                        pCFeatuteCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
-                                        pNewFeature = pCFeatuteCur.NextFeature
+                                        pCFeatureCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
+                                        pNewFeature = pCFeatureCur.NextFeature
                                         Do Until pNewFeature Is Nothing
                                             ' Flux layers can hold arrows from several
                                             ' alternatives; only those with the same alternative
                                             ' ID as the cell are linked.
-                                            If pNewFeature.Value(pCFeatuteCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
-                                                Call EditSinkSource(pCFeatuteCur, pNewFeature, pFeature, theCell, theAlternative)
+                                            If pNewFeature.Value(pCFeatureCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
+                                                Call EditSinkSource(pCFeatureCur, pNewFeature, pFeature, theCell, theAlternative)
                                                 Call StoreResidualbyCell(pFeature, pFeatCur, strCellID, theAlternative)
                                             End If
-                                            pNewFeature = pCFeatuteCur.NextFeature
+                                            pNewFeature = pCFeatureCur.NextFeature
                                         Loop
-                                        pCFeatuteCur.Flush()
+                                        pCFeatureCur.Flush()
                                     End If
                                 Next
                             Else
                                 If Check_IsFluxLayer(i, False, 0) Then
                                     pNewFeatureLayer = pMap.Layer(i)
                                     pNewFC = pNewFeatureLayer.FeatureClass
-                                    pCFeatuteCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
-                                    pNewFeature = pCFeatuteCur.NextFeature
+                                    pCFeatureCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
+                                    pNewFeature = pCFeatureCur.NextFeature
                                     Do Until pNewFeature Is Nothing
-                                        If pNewFeature.Value(pCFeatuteCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
-                                            Call EditSinkSource(pCFeatuteCur, pNewFeature, pFeature, theCell, theAlternative)
+                                        If pNewFeature.Value(pCFeatureCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
+                                            Call EditSinkSource(pCFeatureCur, pNewFeature, pFeature, theCell, theAlternative)
                                             Call StoreResidualbyCell(pFeature, pFeatCur, strCellID, theAlternative)
                                         End If
-                                        pNewFeature = pCFeatuteCur.NextFeature
+                                        pNewFeature = pCFeatureCur.NextFeature
                                     Loop
-                                    pCFeatuteCur.Flush()
+                                    pCFeatureCur.Flush()
                                 End If
                             End If
                         Next
@@ -322,48 +322,48 @@ ErrHandler:
 
         Dim p, i As Short
         Dim pNewFC As ESRI.ArcGIS.Geodatabase.IFeatureClass
-        Dim pCFeatuteCur As ESRI.ArcGIS.Geodatabase.IFeatureCursor
+        Dim pCFeatureCur As ESRI.ArcGIS.Geodatabase.IFeatureCursor
         Dim pNewFeatureLayer As ESRI.ArcGIS.Carto.IFeatureLayer
         Dim pNewFeature As ESRI.ArcGIS.Geodatabase.IFeature
-        Dim fltClass As Object
+        Dim pCompLayer As Object
         Dim pLayer As Object
         Dim strAltID As Object = theAlternative.Id
 
         For i = 0 To pMap.LayerCount - 1
             If TypeOf pMap.Layer(i) Is ESRI.ArcGIS.Carto.IGroupLayer Then
                 pLayer = pMap.Layer(i)
-                fltClass = pLayer
-                For p = 0 To fltClass.count - 1
-                    pLayer = fltClass.Layer(p)
+                pCompLayer = pLayer
+                For p = 0 To pCompLayer.count - 1
+                    pLayer = pCompLayer.Layer(p)
                     If Check_IsFluxLayer(i, True, p) Then
                         pNewFeatureLayer = pLayer
                         pNewFC = pNewFeatureLayer.FeatureClass
-                        pCFeatuteCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
-                        pNewFeature = pCFeatuteCur.NextFeature
+                        pCFeatureCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
+                        pNewFeature = pCFeatureCur.NextFeature
                         Do Until pNewFeature Is Nothing
-                            If pNewFeature.Value(pCFeatuteCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
-                                Call EditSinkSource(pCFeatuteCur, pNewFeature, pFeature, theCell, theAlternative)
+                            If pNewFeature.Value(pCFeatureCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
+                                Call EditSinkSource(pCFeatureCur, pNewFeature, pFeature, theCell, theAlternative)
                                 Call StoreResidualbyCell(pFeature, pFeatureCur, strCellID, theAlternative)
                             End If
-                            pNewFeature = pCFeatuteCur.NextFeature
+                            pNewFeature = pCFeatureCur.NextFeature
                         Loop
-                        pCFeatuteCur.Flush()
+                        pCFeatureCur.Flush()
                     End If
                 Next
             Else
                 If Check_IsFluxLayer(i, False, 0) Then
                     pNewFeatureLayer = pMap.Layer(i)
                     pNewFC = pNewFeatureLayer.FeatureClass
-                    pCFeatuteCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
-                    pNewFeature = pCFeatuteCur.NextFeature
+                    pCFeatureCur = SpatialQuery(pNewFC, pFeature.Shape, esriSpatialRelEnum.esriSpatialRelIntersects)
+                    pNewFeature = pCFeatureCur.NextFeature
                     Do Until pNewFeature Is Nothing
-                        If pNewFeature.Value(pCFeatuteCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
-                            Call EditSinkSource(pCFeatuteCur, pNewFeature, pFeature, theCell, theAlternative)
+                        If pNewFeature.Value(pCFeatureCur.FindField(singletonSBAS.AltIDFld)) = strAltID Then
+                            Call EditSinkSource(pCFeatureCur, pNewFeature, pFeature, theCell, theAlternative)
                             Call StoreResidualbyCell(pFeature, pFeatureCur, strCellID, theAlternative)
                         End If
-                        pNewFeature = pCFeatuteCur.NextFeature
+                        pNewFeature = pCFeatureCur.NextFeature
                     Loop
-                    pCFeatuteCur.Flush()
+                    pCFeatureCur.Flush()
                 End If
             End If
         Next
@@ -816,21 +816,17 @@ ErrHandler:
 
         Dim pSpatialFilter As ESRI.ArcGIS.Geodatabase.ISpatialFilter
         Dim pQueryFilter As ESRI.ArcGIS.Geodatabase.IQueryFilter
-        Dim strShapeFieldName As String
-        Dim pFeatureCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor
 
         pSpatialFilter = New ESRI.ArcGIS.Geodatabase.SpatialFilter
         With pSpatialFilter
             .Geometry = searchGeometry
-            strShapeFieldName = pFeatureClassIN.ShapeFieldName
-            .GeometryField = strShapeFieldName
+            .GeometryField = pFeatureClassIN.ShapeFieldName
             .SpatialRel = spatialRelation
             .WhereClause = whereClause
         End With
 
         pQueryFilter = pSpatialFilter
-        pFeatureCursor = pFeatureClassIN.Search(pQueryFilter, False)
-        Return pFeatureCursor
+        Return pFeatureClassIN.Search(pQueryFilter, False)
 
     End Function
 

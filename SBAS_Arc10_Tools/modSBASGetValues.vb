@@ -103,7 +103,7 @@ L0:
         Dim i As Short
         Dim irowindex As Integer
         Dim pChildLayer As Object
-        Dim pAltID As String = String.Empty
+        Dim strCellID As String = String.Empty
 
         pDoc = singletonSBAS.Doc
         pMap = pDoc.FocusMap
@@ -141,14 +141,14 @@ L0:
                 sAltID = pRow.Value(irowindex)
                 If sAltID = strAltID Then
                     Dim iIDField As Short = pCursor.FindField(singletonSBAS.IDFld)
-                    pAltID = pRow.Value(iIDField)
-                    Dim cell As SBAS2001.Cell = theAlternative.GetCell(pAltID)
+                    strCellID = pRow.Value(iIDField)
+                    Dim cell As SBAS2001.Cell = theAlternative.GetCell(strCellID)
                     If cell.IsParentCell Then
-                        GetParentCellID = pAltID
+                        GetParentCellID = strCellID
                         If bolRemove = True Then
 
                             RemoveSelectedLayer(pFeatLayer)
-                            Return pAltID
+                            Return strCellID
                         End If
                     End If
 
@@ -163,7 +163,7 @@ L0:
 
 
         ' Returning here keeps the normal path from falling into the error handler.
-        Return pAltID
+        Return strCellID
 
 L0:
         WriteErrorMsg(CStr(Err.Number), Err.Description, "GetParentCellID")
@@ -257,13 +257,12 @@ L0:
         pCellFeature = pFCurCells.NextFeature
         Dim cwherestring As String
         Dim sStoreCellID As String
-        Dim eCellids As Double
+        Dim dblResidual As Double
         Dim iCellIndexID As Short
         ' A polyline layer updates residuals in every layer accepted by Check_IsCellLayer that has
         ' rows for the same alternative. Any other geometry writes one residual on the row read
         ' above.
         If pCellFeature.Shape.GeometryType = esriGeometryType.esriGeometryPolyline Then
-            Dim pLineFeature As IFeature = pCellFeature
             For l As Short = 0 To pMap.LayerCount - 1
                 pLayer = pMap.Layer(l)
                 pFeatLayer = Nothing
@@ -316,8 +315,8 @@ L0:
                         ' the same ID and is stored one at a time.
                         While Not pCellFeature Is Nothing
                             sStoreCellID = pCellFeature.Value(iCellIndexID)
-                            eCellids = theAlternative.GetCell(sStoreCellID).Residual
-                            pCellFeature.Value(iResField) = eCellids
+                            dblResidual = theAlternative.GetCell(sStoreCellID).Residual
+                            pCellFeature.Value(iResField) = dblResidual
                             pCellFeature.Store()
                             pCellFeature = pFCurCells.NextFeature
                         End While
@@ -335,12 +334,12 @@ L0:
             Next
         Else
             If String.IsNullOrEmpty(strCellID) Then strCellID = pRow.Value(pCursor.FindField(singletonSBAS.IDFld))
-            eCellids = theAlternative.GetCell(strCellID).Residual
+            dblResidual = theAlternative.GetCell(strCellID).Residual
             Dim iResField As Integer
             iResField = pCursor.FindField(singletonSBAS.ResidualFld)
 
-            eCellids = theAlternative.GetCell(strCellID).Residual
-            pRow.Value(iResField) = eCellids
+            dblResidual = theAlternative.GetCell(strCellID).Residual
+            pRow.Value(iResField) = dblResidual
             pRow.Store()
 
             ClearGraphics()
@@ -386,9 +385,9 @@ L0:
         eCellnames = cCellObj.Label
         pCellFeature.Value(iCellIndexName) = eCellnames
         pCellFeature.Store()
-        Dim eCellids As Double
-        eCellids = cCellObj.Residual
-        pCellFeature.Value(iCellIndexRes) = eCellids
+        Dim dblResidual As Double
+        dblResidual = cCellObj.Residual
+        pCellFeature.Value(iCellIndexRes) = dblResidual
         pCellFeature.Store()
         pCFeatCur.Flush()
 
@@ -421,24 +420,24 @@ L0:
         pCursor = pTable.Search(pQFilter, False)
         pRow = pCursor.NextRow
         Dim sCellID As String
-        Dim iCellidField As Integer
+        Dim iCellNameField As Integer
         Dim pCurCell As ICursor
         Dim pCellRow As IRow
-        Dim pSearh As IQueryFilter
+        Dim pSearch As IQueryFilter
         Dim sCellIDSearching As String
         Dim sCellNames As String
         While Not pRow Is Nothing
             sCellID = pRow.Value(ci)
 
 
-            pSearh = New QueryFilter
+            pSearch = New QueryFilter
             sCellIDSearching = singletonSBAS.IDFld & "="
             sCellIDSearching = sCellIDSearching & "'" & Replace(sCellID, "'", "''") & "'"
-            pSearh.WhereClause = sCellIDSearching
-            pCurCell = pTable.Search(pSearh, False)
+            pSearch.WhereClause = sCellIDSearching
+            pCurCell = pTable.Search(pSearch, False)
             pCellRow = pCurCell.NextRow
             ' Both cursors come from the same table, so this index also fits pCellRow.
-            iCellidField = pCursor.FindField(singletonSBAS.NameFld)
+            iCellNameField = pCursor.FindField(singletonSBAS.NameFld)
 
             While Not pCellRow Is Nothing
                 Dim pcell
@@ -446,21 +445,21 @@ L0:
                 If pcell Is Nothing Then
                     ' CreateCell returns the new cell's ID, which replaces sCellID so the lookups
                     ' below find the new cell.
-                    sCellID = theAlternative.CreateCell(pCellRow.Value(iCellidField), True)
+                    sCellID = theAlternative.CreateCell(pCellRow.Value(iCellNameField), True)
                     pcell = theAlternative.GetCell(sCellID)
                     pCellRow.Value(ci) = sCellID
                     pCellRow.Store()
 
                 End If
-                Dim iResForm As Short
-                Dim eCellids As Double
-                eCellids = theAlternative.GetCell(sCellID).Residual
+                Dim iResField As Short
+                Dim dblResidual As Double
+                dblResidual = theAlternative.GetCell(sCellID).Residual
                 sCellNames = pcell.Label.ToString
-                pRow.Value(iCellidField) = sCellNames
+                pRow.Value(iCellNameField) = sCellNames
                 pRow.Store()
-                iResForm = pCursor.FindField(singletonSBAS.ResidualFld)
-                eCellids = theAlternative.GetCell(sCellID).Residual
-                pRow.Value(iResForm) = eCellids
+                iResField = pCursor.FindField(singletonSBAS.ResidualFld)
+                dblResidual = theAlternative.GetCell(sCellID).Residual
+                pRow.Value(iResField) = dblResidual
                 pRow.Store()
 
                 pCellRow = pCurCell.NextRow
@@ -488,7 +487,7 @@ L0:
         Dim pSpatfilter As ISpatialFilter
         Dim iValField As Short
         Dim AltID As Object = Nothing
-        Dim AltName As String = String.Empty : AltName = String.Empty
+        Dim AltName As String = String.Empty
         Dim strSBASFile As String : strSBASFile = String.Empty
 
         On Error GoTo L0
