@@ -92,7 +92,6 @@ Module modAttTable
         bolFlxLayerFound = False
         lngFlxCnt = 0
 
-
         Dim strFluxID As String
         Dim pAlt As Alternative
         Dim pFlux As Flux
